@@ -1,0 +1,106 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Form remplace la méthode Dispose pour nettoyer la liste des composants.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requise par le Concepteur Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
+    'Peut être modifié à l'aide du Concepteur Windows Form.  
+    'Ne la modifiez pas à l'aide de l'éditeur de code.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
+        Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
+        Me.ToolStripStatusLabelConnected = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStripStatusLabelDownloadFileName = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ToolStripProgressBarDownload = New System.Windows.Forms.ToolStripProgressBar()
+        Me.ToolStripStatusLabelDownloadSpeed = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.PanelTrackManager1 = New PanelTrackManager()
+        Me.StatusStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'StatusStrip1
+        '
+        Me.StatusStrip1.AutoSize = False
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabelConnected, Me.ToolStripStatusLabelDownloadFileName, Me.ToolStripProgressBarDownload, Me.ToolStripStatusLabelDownloadSpeed})
+        Me.StatusStrip1.Location = New System.Drawing.Point(0, 526)
+        Me.StatusStrip1.Name = "StatusStrip1"
+        Me.StatusStrip1.Size = New System.Drawing.Size(1084, 22)
+        Me.StatusStrip1.TabIndex = 7
+        Me.StatusStrip1.Text = "StatusStrip1"
+        '
+        'ToolStripStatusLabelConnected
+        '
+        Me.ToolStripStatusLabelConnected.Name = "ToolStripStatusLabelConnected"
+        Me.ToolStripStatusLabelConnected.Size = New System.Drawing.Size(604, 17)
+        Me.ToolStripStatusLabelConnected.Spring = True
+        Me.ToolStripStatusLabelConnected.Text = "Status connexion 3DMS"
+        Me.ToolStripStatusLabelConnected.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'ToolStripStatusLabelDownloadFileName
+        '
+        Me.ToolStripStatusLabelDownloadFileName.Name = "ToolStripStatusLabelDownloadFileName"
+        Me.ToolStripStatusLabelDownloadFileName.Size = New System.Drawing.Size(193, 17)
+        Me.ToolStripStatusLabelDownloadFileName.Text = "Dimanche 25 decembre 2016 16h40"
+        Me.ToolStripStatusLabelDownloadFileName.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        '
+        'ToolStripProgressBarDownload
+        '
+        Me.ToolStripProgressBarDownload.Name = "ToolStripProgressBarDownload"
+        Me.ToolStripProgressBarDownload.Size = New System.Drawing.Size(200, 16)
+        '
+        'ToolStripStatusLabelDownloadSpeed
+        '
+        Me.ToolStripStatusLabelDownloadSpeed.AutoSize = False
+        Me.ToolStripStatusLabelDownloadSpeed.Name = "ToolStripStatusLabelDownloadSpeed"
+        Me.ToolStripStatusLabelDownloadSpeed.Size = New System.Drawing.Size(70, 17)
+        Me.ToolStripStatusLabelDownloadSpeed.Text = "1000 Kb/s"
+        Me.ToolStripStatusLabelDownloadSpeed.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'PanelTrackManager1
+        '
+        Me.PanelTrackManager1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.PanelTrackManager1.Location = New System.Drawing.Point(0, 0)
+        Me.PanelTrackManager1.Name = "PanelTrackManager1"
+        Me.PanelTrackManager1.Size = New System.Drawing.Size(1084, 526)
+        Me.PanelTrackManager1.TabIndex = 5
+        '
+        'Form1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackColor = System.Drawing.SystemColors.Control
+        Me.ClientSize = New System.Drawing.Size(1084, 548)
+        Me.Controls.Add(Me.PanelTrackManager1)
+        Me.Controls.Add(Me.StatusStrip1)
+        Me.DoubleBuffered = True
+        Me.Icon = Global.My.Resources.Resources.TrackManager
+        Me.MinimumSize = New System.Drawing.Size(800, 500)
+        Me.Name = "Form1"
+        Me.Text = "Microsoft® Visual Studio® 2010"
+        Me.StatusStrip1.ResumeLayout(False)
+        Me.StatusStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents PanelTrackManager1 As PanelTrackManager
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabelConnected As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabelDownloadFileName As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripProgressBarDownload As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripStatusLabelDownloadSpeed As System.Windows.Forms.ToolStripStatusLabel
+
+End Class

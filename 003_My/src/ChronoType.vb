@@ -1,0 +1,5 @@
+Public Enum ChronoType
+    None = 0
+    Magnetic = 1
+    GPS = 2
+End Enum

@@ -1,0 +1,5 @@
+Public Enum DialogSelectMapFileDestinationResult
+	SaveAs
+	SaveAsMy
+	Ignore
+End Enum

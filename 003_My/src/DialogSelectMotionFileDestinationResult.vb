@@ -1,0 +1,5 @@
+Public Enum DialogSelectMotionFileDestinationResult
+	SaveAs
+	SaveAsMy
+	Ignore
+End Enum

@@ -1,0 +1,4 @@
+Public Enum DialogVideoEncodingSucceededResult
+    OK
+    OpenDestinationDirectory
+End Enum

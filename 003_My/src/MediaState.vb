@@ -1,0 +1,5 @@
+Public Enum MediaState
+    Playing
+    Paused
+    Stopped
+End Enum

@@ -1,0 +1,1 @@
+Public Delegate Sub TrackMouseMoveHandler(ByVal sender As Object, ByVal value As Single)

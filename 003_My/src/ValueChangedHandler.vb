@@ -1,0 +1,1 @@
+Public Delegate Sub ValueChangedHandler(ByVal sender As Object, ByVal value As Decimal)
