@@ -152,7 +152,7 @@ Public Class BoxMapDataPerf
     End Function
 
     Private Sub InitializeComponent()
-        Me.TrackCursor = New TrackDataAcq.BoxMapCursor()
+        Me.TrackCursor = New BoxMapCursor()
         Me.SuspendLayout()
         '
         'TrackCursor

@@ -114,7 +114,7 @@ Public Class PanelDataPerf
                         If IO.File.Exists(fullMapFilePath) Then
                             foundMapFile = New MapFile(fullMapFilePath)
                         Else
-                            Dim averageCoordinate As Coordinate = DataAcq.GetAverageCoordinate(value.DataAcqList)
+                            Dim averageCoordinate As Gps.GeoCoordinate = DataAcq.GetAverageCoordinate(value.DataAcqList)
                             foundMapFile = MapFile.GetCloserMapFile(GlobalDefinition.MAP_PATH, averageCoordinate)
                         End If
                     End If

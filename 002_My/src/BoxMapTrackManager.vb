@@ -20,12 +20,12 @@ Public Class BoxMapTrackManager
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
     <System.ComponentModel.Browsable(False)>
-    Public Property TraceMotionMeasurementList As Generic.List(Of MotionMeasurement)
+    Public Property TraceMotionMeasurementList As Generic.List(Of DataAcq)
         Get
             Return Me.BoxTrackTrace1.Trace.MotionMeasurementList
         End Get
-        Set(ByVal value As Generic.List(Of MotionMeasurement))
-            Me.BoxTrackTrace1.Trace.MotionMeasurementList = New Generic.List(Of MotionMeasurement)
+        Set(ByVal value As Generic.List(Of DataAcq))
+            Me.BoxTrackTrace1.Trace.MotionMeasurementList = New Generic.List(Of DataAcq)
         End Set
     End Property
 

@@ -40,9 +40,9 @@ Partial Class PanelTrackManager
         Me.ToolStripMenuItemFileExit = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripMenuItemHelp = New System.Windows.Forms.ToolStripMenuItem()
         Me.TimerMonitor = New System.Windows.Forms.Timer(Me.components)
-        Me.SplitPanelHorizontal1 = New Matrix.SplitPanelHorizontal()
-        Me.TreeViewExplorerMapFile1 = New Matrix.TreeViewExplorerMapFile()
-        Me.BoxMapTrackManager1 = New Matrix.BoxMapTrackManager()
+        Me.SplitPanelHorizontal1 = New SplitPanelHorizontal()
+        Me.TreeViewExplorerMapFile1 = New TreeViewExplorerMapFile()
+        Me.BoxMapTrackManager1 = New BoxMapTrackManager()
         Me.ToolStripContainer1 = New System.Windows.Forms.ToolStripContainer()
         Me.MenuStrip1.SuspendLayout()
         CType(Me.SplitPanelHorizontal1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -261,7 +261,7 @@ Partial Class PanelTrackManager
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents SplitPanelHorizontal1 As Matrix.SplitPanelHorizontal
+    Friend WithEvents SplitPanelHorizontal1 As SplitPanelHorizontal
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents ToolStripMenuItemFile As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItemFileOpen As System.Windows.Forms.ToolStripMenuItem
@@ -276,10 +276,10 @@ Partial Class PanelTrackManager
     Friend WithEvents ToolStripMenuItemFileImportNmea As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItemFileSaveAs As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents TreeViewExplorerMapFile1 As Matrix.TreeViewExplorerMapFile
+    Friend WithEvents TreeViewExplorerMapFile1 As TreeViewExplorerMapFile
     Friend WithEvents ToolStripMenuItemFileSaveToMyMaps As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
-    Friend WithEvents BoxMapTrackManager1 As Matrix.BoxMapTrackManager
+    Friend WithEvents BoxMapTrackManager1 As BoxMapTrackManager
     Friend WithEvents TimerMonitor As System.Windows.Forms.Timer
 
 End Class

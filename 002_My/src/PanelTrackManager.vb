@@ -20,10 +20,10 @@ Partial Public Class PanelTrackManager
     Private _dialogImportMapFile As New OpenFileDialog
     Private _dialogSaveMapFile As New SaveFileDialog
 
-    Private _toolStripMap1 As Matrix.ToolStripMap
-    Private _toolStripMarkerGPS1 As Matrix.ToolStripMarkerGPS
-    Private _toolStripMarkerMagnetic1 As Matrix.ToolStripMarkerMagnetic
-    Private _toolStripTrack1 As Matrix.ToolStripTrack
+    Private _toolStripMap1 As ToolStripMap
+    Private _toolStripMarkerGPS1 As ToolStripMarkerGPS
+    Private _toolStripMarkerMagnetic1 As ToolStripMarkerMagnetic
+    Private _toolStripTrack1 As ToolStripTrack
 
     Private _selectedMapFile As MapFile = Nothing
 
@@ -53,10 +53,10 @@ Partial Public Class PanelTrackManager
 
         ' Only the map and GPS marker strips act on the view directly. The magnetic and track
         ' strips are filled by SelectedMapFile and copied back in OnSave.
-        _toolStripMap1 = New Matrix.ToolStripMap(BoxMapTrackManager1)
-        _toolStripMarkerGPS1 = New Matrix.ToolStripMarkerGPS(BoxMapTrackManager1)
-        _toolStripMarkerMagnetic1 = New Matrix.ToolStripMarkerMagnetic
-        _toolStripTrack1 = New Matrix.ToolStripTrack
+        _toolStripMap1 = New ToolStripMap(BoxMapTrackManager1)
+        _toolStripMarkerGPS1 = New ToolStripMarkerGPS(BoxMapTrackManager1)
+        _toolStripMarkerMagnetic1 = New ToolStripMarkerMagnetic
+        _toolStripTrack1 = New ToolStripTrack
 
         ToolStripContainer1.TopToolStripPanel.Join(_toolStripTrack1)
         ToolStripContainer1.TopToolStripPanel.Join(_toolStripMarkerMagnetic1)
@@ -253,7 +253,7 @@ Partial Public Class PanelTrackManager
                 ' Opened map files start with no filter and a hidden track strip. Imports start at
                 ' the low filter with the strip shown.
                 Me.SelectedMapFile = New MapFile(path)
-                _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterNone
+                _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterNone
                 _toolStripTrack1.Visible = False
             Catch ex As Exception
                 SelectedMapFile = Nothing
@@ -283,7 +283,7 @@ Partial Public Class PanelTrackManager
 
                 Try
                     Me.SelectedMapFile = New MapFile(_dialogOpenMapFile.FileName)
-                    _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterNone
+                    _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterNone
                     _toolStripTrack1.Visible = False
 
                 Catch ex As Exception
@@ -334,7 +334,7 @@ Partial Public Class PanelTrackManager
                 Me.SelectedMapFile = map1
 
                 If SelectedMapFile.TrackCoordinateBounds.Valid Then
-                    _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterLow
+                    _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterLow
                     _toolStripTrack1.Visible = True
                 End If
 
@@ -378,7 +378,7 @@ Partial Public Class PanelTrackManager
                 Me.SelectedMapFile = map1
 
                 If SelectedMapFile.TrackCoordinateBounds.Valid Then
-                    _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterLow
+                    _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterLow
                     _toolStripTrack1.Visible = True
                 End If
 
@@ -413,7 +413,7 @@ Partial Public Class PanelTrackManager
                 Me.SelectedMapFile = map1
 
                 If SelectedMapFile.TrackCoordinateBounds.Valid Then
-                    _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterLow
+                    _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterLow
                     _toolStripTrack1.Visible = True
                 End If
 
@@ -507,7 +507,7 @@ Partial Public Class PanelTrackManager
             Me.SelectedMapFile.TrackCoordinateList = _toolStripTrack1.TrackCoordinateList
             _toolStripTrack1.TrackCoordinateList = SelectedMapFile.TrackCoordinateList
 
-            _toolStripTrack1.FilterLevel = Matrix.TrackFilterLevel.TrackFilterNone
+            _toolStripTrack1.FilterLevel = TrackFilterLevel.TrackFilterNone
             _toolStripTrack1.Visible = False
 
             Me.SelectedMapFile.MarkerMagneticCount = _toolStripMarkerMagnetic1.MarkerMagneticCount

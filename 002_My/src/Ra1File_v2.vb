@@ -1,7 +1,7 @@
 Option Compare Text
 
 Public Class Ra1File_v2
-    Inherits Ra1File_v1
+    Inherits Ra1File
     Public Const CurrentVersion As String = "2.0.0.0"
     Public Const AccelMax As Single = 2.0
     Public Const AngleMax As Single = 90.0
@@ -43,7 +43,7 @@ Public Class Ra1File_v2
             Try
                 If String.Compare(FileId, reader.ReadString()) = 0 Then
                     Dim version = reader.ReadString()
-                    If String.Compare(version, Ra1File_v1.CurrentVersion) = 0 Then
+                    If String.Compare(version, Ra1File.CurrentVersion) = 0 Then
                         ' Closed before the version 1 handler runs, so this handle no longer holds
                         ' the file while that handler works on it.
                         stream.Close()
@@ -114,9 +114,9 @@ Public Class Ra1File_v2
             Try
                 If String.Compare(FileId, reader.ReadString()) = 0 Then
                     Dim version = reader.ReadString()
-                    If String.Compare(version, Ra1File_v1.CurrentVersion) = 0 Then
+                    If String.Compare(version, Ra1File.CurrentVersion) = 0 Then
                         stream.Close()
-                        Return Ra1File_v1.GetFlagNewValue(filePath)
+                        Return Ra1File.GetFlagNewValue(filePath)
                     ElseIf String.Compare(version, CurrentVersion) = 0 Then
                         Dim flagNew = reader.ReadBoolean()
 
@@ -155,9 +155,9 @@ Public Class Ra1File_v2
             Try
                 If String.Compare(FileId, reader.ReadString()) = 0 Then
                     Dim version = reader.ReadString()
-                    If String.Compare(version, Ra1File_v1.CurrentVersion) = 0 Then
+                    If String.Compare(version, Ra1File.CurrentVersion) = 0 Then
                         stream.Close()
-                        Return Ra1File_v1.SetMapPath(filePath, value)
+                        Return Ra1File.SetMapPath(filePath, value)
                     ElseIf String.Compare(version, CurrentVersion) = 0 Then
                         Dim flagNew = reader.ReadBoolean()
                         ' Taken after the flag, so only the map path onward is moved.
@@ -209,9 +209,9 @@ Public Class Ra1File_v2
             Try
                 If String.Compare(FileId, reader.ReadString()) = 0 Then
                     Dim version = reader.ReadString()
-                    If String.Compare(version, Ra1File_v1.CurrentVersion) = 0 Then
+                    If String.Compare(version, Ra1File.CurrentVersion) = 0 Then
                         stream.Close()
-                        Return Ra1File_v1.GetMapPath(filePath)
+                        Return Ra1File.GetMapPath(filePath)
                     ElseIf String.Compare(version, CurrentVersion) = 0 Then
                         Dim flagNew = reader.ReadBoolean()
                         Dim mapPath = reader.ReadString()

@@ -4,8 +4,6 @@ Imports System.IO
 Imports System.Reflection
 Imports System.ComponentModel
 
-Imports Utils = Matrix.Utils
-Imports StringExtension = Matrix.StringExtension
 
 Public Class ToolStripButtonExplorer
     Inherits ToolStripDropDownButton

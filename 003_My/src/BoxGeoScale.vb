@@ -43,6 +43,20 @@ Public Class BoxGeoScale
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the text above a SCALE_WIDTH bracket and sizes the control to them; SizeChanged keeps
+    ''' the right edge in place.
+    ''' </summary>
+    Public Sub SetScaleText(ByVal text As String)
+        _text = text
+        Dim textSize As Size = TextRenderer.MeasureText(_text, Me.Font)
+        Dim top As Integer = BORDER_HEIGHT + textSize.Height + SEP
+        _scalePoints = New Point() {New Point(BORDER_WIDTH, top), New Point(BORDER_WIDTH, top + SCALE_HEIGHT), New Point(BORDER_WIDTH + SCALE_WIDTH, top + SCALE_HEIGHT), New Point(BORDER_WIDTH + SCALE_WIDTH, top)}
+        _controlSize = New Size(BORDER_WIDTH * 2 + Math.Max(textSize.Width, SCALE_WIDTH), top + SCALE_HEIGHT + BORDER_HEIGHT)
+        BoxGeoScale_SizeChanged(Me, EventArgs.Empty)
+        Invalidate()
+    End Sub
+
 #End Region
 
 #Region "Private methods"

@@ -84,19 +84,19 @@ Public Class BoxMap
     End Property
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden), Browsable(False)> _
-    Public Property TraceMotionMeasurementList() As List(Of MotionMeasurement)
+    Public Property TraceMotionMeasurementList() As List(Of DataAcq)
         Get
             Return BoxTrackTrace1.Trace.MotionMeasurementList
         End Get
-        Set(ByVal value As List(Of MotionMeasurement))
+        Set(ByVal value As List(Of DataAcq))
 
             ' Default value
             If (value Is Nothing) Then
-                value = New List(Of MotionMeasurement)
+                value = New List(Of DataAcq)
             End If
 
             ' Detect end of changes
-            If (value.SequenceEqual(BoxTrackTrace1.Trace.MotionMeasurementList, New MotionMeasurementEqualityComparer)) Then
+            If (value.SequenceEqual(BoxTrackTrace1.Trace.MotionMeasurementList, New DataAcqEqualityComparer)) Then
                 Exit Property
             End If
 
@@ -188,7 +188,7 @@ Public Class BoxMap
         Else
             ' MapBackground and MapBounds Calulation
             Dim coordList As New List(Of Gps.GeoCoordinate)
-            For Each item As MotionMeasurement In BoxTrackTrace1.Trace.MotionMeasurementList
+            For Each item As DataAcq In BoxTrackTrace1.Trace.MotionMeasurementList
                 coordList.Add(item.Coordinate)
             Next
             after = New Gps.GeoBounds(coordList)

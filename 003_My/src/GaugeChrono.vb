@@ -196,7 +196,7 @@ Public Class GaugeChrono
         Dim maxWidth As Single = 0
 
         ' Scales with height: 74 × 0.2 = 14.8, the size used for measuring in the constructor.
-        Dim fontUnit As Font = New Font("Microsoft Sans Serif", Me.Height * 0.2, FontStyle.Regular)
+        Dim fontUnit As Font = New Font("Microsoft Sans Serif", CSng(Me.Height * 0.2), FontStyle.Regular)
         maxWidth = Math.Max(maxWidth, e.Graphics.MeasureString(_currentLapText, fontUnit).Width)
         maxWidth = Math.Max(maxWidth, e.Graphics.MeasureString(_bestLapText, fontUnit).Width)
 

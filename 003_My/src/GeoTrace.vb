@@ -22,7 +22,7 @@ Public Class GeoTrace
     ' **************************************************************************
     ' Properties
     Private _boxmap As BoxTrackTrace
-    Private _motionMeasurementList As New List(Of MotionMeasurement)
+    Private _motionMeasurementList As New List(Of DataAcq)
 
     ' **************************************************************************
     ' Constructors
@@ -61,7 +61,7 @@ Public Class GeoTrace
         ' trace plotting
         Dim ptPrev, ptCurr As PointF
 
-        For Each measure As MotionMeasurement In MotionMeasurementList
+        For Each measure As DataAcq In MotionMeasurementList
             ptCurr = gg.GetPointFromCoordinate(measure.Coordinate)
 
             ' The first measurement only seeds ptPrev, and each segment takes the colour of its
@@ -96,16 +96,16 @@ Public Class GeoTrace
     ' Properties
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property MotionMeasurementList() As List(Of MotionMeasurement)
+    Public Property MotionMeasurementList() As List(Of DataAcq)
         Get
             Return _motionMeasurementList
         End Get
-        Set(ByVal value As List(Of MotionMeasurement))
+        Set(ByVal value As List(Of DataAcq))
             ' Nothing becomes an empty list. An equal sequence keeps the old list, and nothing
             ' here repaints.
-            If value Is Nothing Then value = New List(Of MotionMeasurement)
+            If value Is Nothing Then value = New List(Of DataAcq)
 
-            If value.SequenceEqual(_motionMeasurementList, New MotionMeasurementEqualityComparer) Then Exit Property
+            If value.SequenceEqual(_motionMeasurementList, New DataAcqEqualityComparer) Then Exit Property
 
             _motionMeasurementList = value
         End Set

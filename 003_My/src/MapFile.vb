@@ -130,6 +130,48 @@ Partial Public Class MapFile
     Public Sub New()
     End Sub
 
+    ''' <summary>Charge le fichier maps passé en argument, lu dans l'ordre où Save l'écrit.</summary>
+    Public Sub New(path As String)
+        Dim info As String = "invalid_file_format_info"
+        Me.Path = path
+
+        Dim reader As BinaryReader
+        Try
+            reader = New BinaryReader(New FileStream(Me.Path, FileMode.Open, FileAccess.Read))
+        Catch ex As Exception
+            Throw New System.Exception(ResourceManager.GetText("file_system", "open_file_error_info", Name))
+        End Try
+
+        Try
+            If Not reader.ReadString.Equals(FILE_ID) Then Throw New System.Exception
+            If String.Compare(reader.ReadString, FILE_CURRENT_VERSION) > 0 Then
+                info = "incorrect_file_version_info"
+                Throw New System.Exception
+            End If
+
+            _coordinatesBounds = New GeoBounds(reader.ReadDouble, reader.ReadDouble, reader.ReadDouble, reader.ReadDouble)
+            _orientation = reader.ReadInt32
+
+            ' The name gives back the marker's type and number.
+            For i As Integer = 1 To reader.ReadInt32
+                _markerGpsList.Add(New GpsMarker(reader.ReadString, New GeoCoordinate(reader.ReadDouble, reader.ReadDouble)))
+            Next
+
+            _trackWidth = reader.ReadDouble
+
+            For i As Integer = 1 To reader.ReadInt32
+                _trackCoordinateList.Add(New GeoCoordinate(reader.ReadDouble, reader.ReadDouble))
+            Next
+
+            _markerMagneticCount = reader.ReadInt32
+            _markerMagneticStartIndex = reader.ReadInt32
+        Catch ex As Exception
+            Throw New System.Exception(ResourceManager.GetText("file_system", "open_file_error_info", Name) & vbNewLine & ResourceManager.GetText("file_system", info))
+        Finally
+            reader.Close()
+        End Try
+    End Sub
+
     ''' <summary>Surveille la suppression ou le déplacement du fichier.</summary>
     Private Sub FileSystemMonitor_Removed(sender As Object, src As String)
         ' src may be a directory, so a file inside a removed folder also loses its path.
@@ -228,11 +270,16 @@ Partial Public Class MapFile
     End Property
 
     ''' <summary>Renvoi ou définit la liste des coordonnées d'un parcours Gps.</summary>
-    Public ReadOnly Property TrackCoordinateList As List(Of GeoCoordinate)
+    Public Property TrackCoordinateList As List(Of GeoCoordinate)
         Get
             ' Il faut isoler l'objet, retourner une copie...
             Return New List(Of GeoCoordinate)(_trackCoordinateList)
         End Get
+        Set(value As List(Of GeoCoordinate))
+            ' Copie elle aussi ; les limites suivent le nouveau parcours.
+            _trackCoordinateList = New List(Of GeoCoordinate)(value)
+            _coordinatesBounds = New GeoBounds(_trackCoordinateList)
+        End Set
     End Property
 
     ''' <summary>Renvoi ou définit le nombre de points absolus du fichier maps.</summary>

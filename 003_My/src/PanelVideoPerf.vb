@@ -18,7 +18,7 @@ Public Class PanelVideoPerf
 
     Private _privateProfile As New PrivateProfile(GlobalDefinition.CONFIG_FILE_PATH)
     Private _dialogVideoRecordSettings As DialogVideoEncodingSettings = New DialogVideoEncodingSettings
-    Private _dialogVideoRecordProgress As DialogVideoEncodingProgress = New DialogVideoEncodingProgress
+    Private _dialogVideoRecordProgress As DialogConversionProgress = New DialogConversionProgress
 
     Private _dialogHorizon As DialogHorizon = New DialogHorizon
 

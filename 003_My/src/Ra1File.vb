@@ -43,8 +43,6 @@ Partial Public Class Ra1File
     Protected _speedMax As Double = 0
     Protected _isAngleValid As Boolean = False
 
-    Private _motionList As New List(Of MotionMeasurement)
-
     ''' <summary>
     ''' One field is shared by every instance and every shared helper, and each call clears it at
     ''' its start, so it only describes the most recent call on any file.
@@ -226,11 +224,11 @@ Partial Public Class Ra1File
                 bw.Write(CurrentVersion)
 
                 ' Write Data Body
-                bw.Write(_motionList.Count)
+                bw.Write(_dataAcqList.Count)
                 ' Each record is 28 bytes: a 4-byte timestamp followed by six values narrowed to
                 ' 4-byte Single. The helpers skip motions as count × 28, so this layout and that
                 ' constant must change together. Reloaded values keep only Single precision.
-                For Each Motion As MotionMeasurement In _motionList
+                For Each Motion As DataAcq In _dataAcqList
                     bw.Write(Motion.Timestamp)
                     bw.Write(CSng(Motion.Coordinate.Longitude))
                     bw.Write(CSng(Motion.Coordinate.Latitude))
@@ -270,6 +268,96 @@ Partial Public Class Ra1File
         Catch ex As Exception
             _lastError = ResourceManager.GetText("file_system", "save_file_error_info", System.IO.Path.GetFileNameWithoutExtension(_path))
         End Try
+
+        Return resultFlag
+    End Function
+
+    ''' <summary>
+    ''' Reads a version-1 .ra1 (a later version is refused). Any other content is handed to
+    ''' RmzFile, so an .rmz recording loads too, and so does an .rmz that Save has since rewritten
+    ''' in this layout. Speed is the stored km/h value, Accel and AccelX come from its changes,
+    ''' Angle is the stored angle. Failures return False with _lastError set.
+    ''' </summary>
+    Public Function Load(ByVal path As String) As Boolean
+        Dim resultFlag As Boolean = False
+        Dim isRmz As Boolean = False
+        _lastError = String.Empty
+        _path = path
+
+        Try
+            Dim fs As New System.IO.FileStream(path, FileMode.Open, FileAccess.Read)
+            Dim br As New System.IO.BinaryReader(fs)
+            Try
+                ' File Id
+                isRmz = String.Compare(FileId, br.ReadString) <> 0
+                If isRmz Then Exit Try
+
+                ' File Version
+                _version = br.ReadString
+                If String.Compare(_version, CurrentVersion) > 0 Then
+                    _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(path)) + vbCrLf + ResourceManager.GetText("file_system", "incorrect_file_version_info")
+                    Exit Try
+                End If
+
+                ' Data Body - Motions, in the order Save writes them
+                Dim accelGps As New AccelGps
+                For i As Integer = 1 To br.ReadInt32()
+                    Dim acq As New DataAcq
+                    acq.Timestamp = br.ReadUInt32
+                    acq.Coordinate.Longitude = br.ReadSingle
+                    acq.Coordinate.Latitude = br.ReadSingle
+                    acq.SpeedRaw = br.ReadSingle
+                    acq.AngleX = br.ReadSingle
+                    acq.AccelRawX = br.ReadSingle
+                    acq.AccelY = br.ReadSingle
+                    acq.Speed = acq.SpeedRaw
+                    acq.Accel = accelGps.GetValue(acq.Timestamp, acq.Speed)
+                    acq.AccelX = acq.Accel
+                    acq.Angle = acq.AngleX
+                    _dataAcqList.Add(acq)
+                Next
+
+                ' Data Body - Chrono A
+                For i As Integer = 1 To br.ReadInt32()
+                    Dim chrono As New ChronoMeasurement
+                    chrono.Timestamp = br.ReadUInt32
+                    _magneticChronoList.Add(chrono)
+                Next
+
+                ' Minor
+                _mapPath = br.ReadString
+                _chronoType = br.ReadByte
+                _videoPath = br.ReadString
+                _videoOffset = br.ReadDouble
+                _flagNew = br.ReadBoolean
+
+                resultFlag = True
+            Catch ex As Exception
+                _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(path)) + vbCrLf + ResourceManager.GetText("file_system", "invalid_file_format_info")
+            End Try
+            fs.Close()
+
+            If isRmz Then
+                ' RmzFile throws with its own message, which becomes _lastError below.
+                Dim rmz As New RmzFile(path)
+                _version = rmz.Version
+                _dataAcqList = rmz.MotionList
+                _magneticChronoList = rmz.MagneticChronoList
+                _mapPath = rmz.MapFilePath
+                _chronoType = rmz.ChronoType
+                _videoPath = rmz.VideoFilePath
+                _videoOffset = rmz.VideoOffset
+                _flagNew = rmz.FlagNew
+                resultFlag = True
+            End If
+        Catch ex As Exception
+            _lastError = If(isRmz, ex.Message, ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(path)))
+        End Try
+
+        If resultFlag Then
+            _speedMax = If(_dataAcqList.Count > 0, _dataAcqList.Max(Function(acq) acq.Speed), 0)
+            _isAngleValid = _dataAcqList.Exists(Function(acq) acq.AngleX <> 0)
+        End If
 
         Return resultFlag
     End Function

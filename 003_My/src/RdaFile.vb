@@ -72,8 +72,8 @@ Public Class RdaFile
             Try
                 ' File1.1: Write version
                 bwRa1.Write(Ra1File.FileId)
-                ' This is RdaFile's own CurrentVersion constant, not Ra1File's.
-                bwRa1.Write(CurrentVersion)
+                ' The version-2 layout below, under the label Ra1File_v2 reads back.
+                bwRa1.Write(Ra1File_v2.CurrentVersion)
                 bwRa1.Write(True)
 
                 ' File1.2: Write data

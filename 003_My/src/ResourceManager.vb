@@ -26,7 +26,7 @@ Public Class ResourceManager
         End Try
     End Function
 
-    Public Shared Function GetText(ByVal category As String, ByVal name As String, ByVal arg As Object()) As String
+    Public Shared Function GetText(ByVal category As String, ByVal name As String, ByVal ParamArray arg As Object()) As String
         Return String.Format(GetText(category, name), arg)
     End Function
 

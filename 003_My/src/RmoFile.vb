@@ -20,7 +20,7 @@ Public Class RmoFile
     End Enum
     Public Const FileExtension As String = ".rmo"
     Private _path As String = String.Empty
-    Private _motionList As New List(Of MotionMeasurement)
+    Private _motionList As New List(Of DataAcq)
     Private _ChronomagneticList As New List(Of ChronoMeasurement)
 #End Region ' Members
 
@@ -35,7 +35,7 @@ Public Class RmoFile
     ''' </summary>
     Public Sub New(path As String)
         Dim binaryReader As IO.BinaryReader
-        Dim motion As MotionMeasurement
+        Dim motion As DataAcq
         Dim chrono As ChronoMeasurement
 
         ' Path and Name
@@ -55,7 +55,7 @@ Public Class RmoFile
 
                     Select Case binaryReader.ReadByte()
                         Case RecordId.MOTION_RECORD
-                            motion = New MotionMeasurement
+                            motion = New DataAcq
                             ' Reading data.
                             motion.Timestamp = binaryReader.ReadUInt32()
 
@@ -119,11 +119,11 @@ Public Class RmoFile
         End Set
     End Property
 
-    Public Property MotionList() As List(Of MotionMeasurement)
+    Public Property MotionList() As List(Of DataAcq)
         Get
             Return _motionList
         End Get
-        Set(ByVal value As List(Of MotionMeasurement))
+        Set(ByVal value As List(Of DataAcq))
             _motionList = value
         End Set
     End Property

@@ -16,7 +16,7 @@ Partial Public Class RmzFile
     Private _version As String = String.Empty 'File Version ID
 
     'Data
-    Private _motionList As New List(Of MotionMeasurement)
+    Private _motionList As New List(Of DataAcq)
 
     Private _magneticChronoList As New List(Of ChronoMeasurement)
 
@@ -74,11 +74,11 @@ Partial Public Class RmzFile
     End Property
 
     'Data
-    Public Property MotionList() As List(Of MotionMeasurement)
+    Public Property MotionList() As List(Of DataAcq)
         Get
             Return _motionList
         End Get
-        Set(value As List(Of MotionMeasurement))
+        Set(value As List(Of DataAcq))
             _motionList = value
         End Set
     End Property
@@ -147,6 +147,82 @@ Partial Public Class RmzFile
     End Property
 
 #End Region
+
+    ''' <summary>
+    ''' Reads what Save writes, or an older version of it: 1.0 and 1.1 stop after the chrono list,
+    ''' 1.2 adds the map path, 1.3 the chrono type and video path, 1.4 the video offset and the
+    ''' flag (see the MoveTillVersion helpers). Timestamps go through TimestampCorrection, Speed is
+    ''' the stored km/h value and Accel/AccelX come from its changes. Throws with the reason.
+    ''' </summary>
+    Public Sub Open(ByVal path As String)
+
+        Dim motionFileReader As BinaryReader
+        Dim errorInfo As String = "invalid_file_format_info"
+
+        Me.Path = path
+
+        Try
+            motionFileReader = New BinaryReader(New FileStream(path, FileMode.Open, FileAccess.Read))
+        Catch ex As Exception
+            Throw New Exception(ResourceManager.GetText("file_system", "open_file_error_info", Name))
+        End Try
+
+        Try
+            'Vérification du type de fichier
+            If Not motionFileReader.ReadString.Equals(FILE_ID) Then Throw New Exception
+
+            'Vérification de la Version du fichier
+            Version = motionFileReader.ReadString
+            If String.Compare(Version, FILE_CURRENT_VERSION) > 0 Then
+                errorInfo = "incorrect_file_version_info"
+                Throw New Exception
+            End If
+
+            Dim timestamps As New TimestampCorrection
+            Dim accelGps As New AccelGps
+            MotionList = New List(Of DataAcq)
+            For i As Integer = 1 To motionFileReader.ReadInt32()
+                Dim record As New DataAcq
+                record.Timestamp = timestamps.GetValue(motionFileReader.ReadUInt32())
+                record.Coordinate.Longitude = motionFileReader.ReadDouble()
+                record.Coordinate.Latitude = motionFileReader.ReadDouble()
+                record.SpeedRaw = motionFileReader.ReadDouble()
+                record.AccelRawX = motionFileReader.ReadDouble() / 100
+                record.AngleX = motionFileReader.ReadInt32()
+                record.Speed = record.SpeedRaw
+                record.Accel = accelGps.GetValue(record.Timestamp, record.Speed)
+                record.AccelX = record.Accel
+                record.Angle = record.AngleX
+                MotionList.Add(record)
+            Next
+
+            MagneticChronoList = New List(Of ChronoMeasurement)
+            For i As Integer = 1 To motionFileReader.ReadInt32()
+                Dim record As New ChronoMeasurement
+                record.Timestamp = motionFileReader.ReadUInt32()
+                MagneticChronoList.Add(record)
+            Next
+
+            If String.Compare(Version, "1.2") >= 0 Then MapFilePath = motionFileReader.ReadString
+            If String.Compare(Version, "1.3") >= 0 Then
+                Me.ChronoType = motionFileReader.ReadByte
+                VideoFilePath = motionFileReader.ReadString
+            End If
+            If String.Compare(Version, "1.4") >= 0 Then
+                VideoOffset = motionFileReader.ReadDouble
+                FlagNew = motionFileReader.ReadBoolean
+            End If
+
+            MaxSpeed = If(MotionList.Count > 0, MotionList.Max(Function(x) x.Speed), 0)
+
+        Catch ex As Exception
+            Throw New Exception(ResourceManager.GetText("file_system", "open_file_error_info", Name) & ControlChars.NewLine & _
+                ResourceManager.GetText("file_system", errorInfo))
+        Finally
+            motionFileReader.Close()
+        End Try
+
+    End Sub
 
     ''' <summary>
     ''' An existing read-only file is refused. Every exception is caught here, and the caller only
@@ -406,7 +482,7 @@ Partial Public Class RmzFile
         If x Is Nothing Or y Is Nothing Then Return False
 
         'If the content is different
-        If Not Enumerable.SequenceEqual(x.MotionList, y.MotionList, New MotionMeasurementEqualityComparer) Then Return False
+        If Not Enumerable.SequenceEqual(x.MotionList, y.MotionList, New DataAcqEqualityComparer) Then Return False
         If Not Enumerable.SequenceEqual(x.MagneticChronoList, y.MagneticChronoList, New ChronoMeasurementEqualityComparer) Then Return False
         If Not x.MapFilePath.Equals(y.MapFilePath) Then Return False
         If x.ChronoType <> y.ChronoType Then Return False

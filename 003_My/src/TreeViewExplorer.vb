@@ -600,7 +600,7 @@ Public Class TreeViewExplorer
             Do
 
                 folder = targetFolder
-                If (DialogExplorerRename.ShowDialog(Me, ResourceManager.GetText("file_system", "rename_folder"), folder) <> Windows.Forms.DialogResult.OK) Then Return
+                If (DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "rename_folder"), folder) <> Windows.Forms.DialogResult.OK) Then Return
                 targetPath = Path.Combine(Path.GetDirectoryName(sourcePath), folder)
                 ' Only sibling nodes are checked, so a folder created on disk since the last
                 ' refresh shows up as the rename error instead.
@@ -639,7 +639,7 @@ Public Class TreeViewExplorer
             Do
 
                 fileName = targetFile
-                If (DialogExplorerRename.ShowDialog(Me, ResourceManager.GetText("file_system", "rename_file"), fileName) <> Windows.Forms.DialogResult.OK) Then Return
+                If (DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "rename_file"), fileName) <> Windows.Forms.DialogResult.OK) Then Return
                 ' The original extension is always kept, and ChangeExtension replaces any dot
                 ' suffix that was typed: "v1.2" on "a.txt" becomes "v1.txt".
                 targetPath = Path.Combine(Path.GetDirectoryName(sourcePath), Path.ChangeExtension(fileName, Path.GetExtension(sourcePath)))

@@ -30,7 +30,7 @@ Public Class YzfFile
 
         Dim Result As Boolean = False
 
-        Dim MotionList As New List(Of MotionMeasurement)
+        Dim MotionList As New List(Of DataAcq)
         Dim MagneticChronoList As New List(Of ChronoMeasurement)
 
         _lastError = String.Empty
@@ -55,7 +55,7 @@ Public Class YzfFile
                                 ' fixed sizes: 4 + 4 + 4 + 2 + 1 + 1 + 1 = 17 bytes.
                                 Dim newDataLen As Byte = ra1Reader.ReadByte()
 
-                                Dim MotionRecordTemp As New MotionMeasurement
+                                Dim MotionRecordTemp As New DataAcq
 
                                 MotionRecordTemp.Timestamp = ra1Reader.ReadUInt32()
                                 MotionRecordTemp.Coordinate.Longitude = ra1Reader.ReadSingle()
@@ -126,7 +126,7 @@ Public Class YzfFile
 
                     ra1Writer.Write(MotionList.Count)
 
-                    For Each record As MotionMeasurement In MotionList
+                    For Each record As DataAcq In MotionList
                         ra1Writer.Write(record.Timestamp)
                         ra1Writer.Write(CSng(record.Coordinate.Longitude))
                         ra1Writer.Write(CSng(record.Coordinate.Latitude))

@@ -836,6 +836,16 @@ Namespace My.Resources
         End Property
 
         '''<summary>
+        '''  Recherche une ressource localisée de type System.Drawing.Icon.
+        '''</summary>
+        Friend ReadOnly Property TrackManager() As System.Drawing.Icon
+            Get
+                Dim obj As Object = ResourceManager.GetObject("TrackManager", resourceCulture)
+                Return CType(obj, System.Drawing.Icon)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Recherche une ressource localisée de type System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property Width_32() As System.Drawing.Bitmap
