@@ -71,8 +71,16 @@ Public Class Form1
         AddHandler Me.PanelTrackManager1.ToolStripMenuItemHelp.Click, AddressOf ToolStripMenuItemAbout_Click
         AddHandler Me.PanelTrackManager1.TreeViewExplorerMapFile1.FileSystemElementMoved, AddressOf TreeViewExplorer_MapFileMoved
 
+        ' Initialize dataperf and videoperf
+        Me.PanelDataPerf1.ToolStripButtonExplorerMap1.RootDirectory = MAP_PATH
+        AddHandler Me.PanelDataPerf1.ToolStripMenuItemFileExit.Click, AddressOf ToolStripMenuItemExit_Click
+        AddHandler Me.PanelDataPerf1.ToolStripMenuItemHelp.Click, AddressOf ToolStripMenuItemAbout_Click
+        Me.PanelVideoPerf1.ToolStripButtonExplorerMap1.RootDirectory = MAP_PATH
+        AddHandler Me.PanelVideoPerf1.ToolStripMenuItemFileExit.Click, AddressOf ToolStripMenuItemExit_Click
+        AddHandler Me.PanelVideoPerf1.ToolStripMenuItemHelp.Click, AddressOf ToolStripMenuItemAbout_Click
+
         ' On affiche le PanelTrackManager
-        Me.PanelTrackManager1.Show()
+        ShowPanel(ToolStripButtonTrackManager)
 
         ' Restore window state
         RestoreWindowDisposition()
@@ -86,6 +94,8 @@ Public Class Form1
 
             ' fermature du volet PanelTrackManager
             Me.PanelTrackManager1.Close()
+            Me.PanelDataPerf1.Close()
+            Me.PanelVideoPerf1.Close()
             _formClosing = True
         End If
 
@@ -112,6 +122,31 @@ Public Class Form1
         ' The status strip's height is left free. With the designer sizes, 548 - 22 gives a height
         ' of 526.
         PanelTrackManager1.Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height - Me.StatusStrip1.Height)
+    End Sub
+
+    ''' <summary>Shows the panel of the button, through the panels' own Show and Hide, which move the shortcut keys</summary>
+    Private Sub ShowPanel(ByVal sender As Object, Optional ByVal e As EventArgs = Nothing) Handles ToolStripButtonTrackManager.Click, ToolStripButtonDataPerf.Click, ToolStripButtonVideoPerf.Click
+        If sender IsNot ToolStripButtonTrackManager Then Me.PanelTrackManager1.Hide()
+        If sender IsNot ToolStripButtonDataPerf Then Me.PanelDataPerf1.Hide()
+        If sender IsNot ToolStripButtonVideoPerf Then Me.PanelVideoPerf1.Hide()
+        If sender Is ToolStripButtonTrackManager Then Me.PanelTrackManager1.Show()
+        If sender Is ToolStripButtonDataPerf Then Me.PanelDataPerf1.Show()
+        If sender Is ToolStripButtonVideoPerf Then Me.PanelVideoPerf1.Show()
+        For Each button As ToolStripButton In Me.ToolStripPanels.Items
+            button.Checked = button Is sender
+        Next
+    End Sub
+
+    Private _windowStateBeforeFullScreen As FormWindowState = FormWindowState.Normal
+
+    Private Sub PanelVideoPerf1_FullScreenStateChanged(ByVal sender As Object, ByVal state As Boolean) Handles PanelVideoPerf1.FullScreenStateChanged
+        ' In full screen the video panel alone covers the screen
+        If state Then _windowStateBeforeFullScreen = Me.WindowState
+        Me.StatusStrip1.Visible = Not state
+        Me.ToolStripPanels.Visible = Not state
+        Me.FormBorderStyle = If(state, FormBorderStyle.None, FormBorderStyle.Sizable)
+        Me.WindowState = FormWindowState.Normal
+        Me.WindowState = If(state, FormWindowState.Maximized, _windowStateBeforeFullScreen)
     End Sub
 
     Private WithEvents dialogDownloadProgress As New DialogApplicationUpdateDownloadProgress()
