@@ -3,11 +3,6 @@ Imports System.Reflection
 Public Class FileTests
     Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "FileTests", Guid.NewGuid().ToString("N"))).FullName
 
-    Shared Sub New()
-        ' The messages come from Res.xml beside App.exe; here the process is the test runner.
-        GetType(ResourceManager).GetField("_filePath", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Path.Combine(Path.GetDirectoryName(GetType(ResourceManager).Assembly.Location), "Res.xml"))
-    End Sub
-
     Private Function Write(name As String, body As Action(Of BinaryWriter)) As String
         Dim p As String = Path.Combine(_dir, name)
         Using w As New BinaryWriter(File.Create(p))
