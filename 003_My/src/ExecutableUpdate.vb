@@ -37,7 +37,8 @@ Public Class ExecutableUpdate
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
 
         Try
-            Using xr As XmlReader = XmlReader.Create(UPDATE_INFOS_URL, settings)
+            ' Config.ini [DEBUG] UpdateInfosUrl, when set, replaces the fixed address.
+            Using xr As XmlReader = XmlReader.Create(New PrivateProfile(CONFIG_FILE_PATH).GetString("DEBUG", "UpdateInfosUrl", UPDATE_INFOS_URL), settings)
                 While xr.Read()
                     If ThreadRemoteFileInfos.CancellationPending Then
                         Exit While
@@ -141,7 +142,7 @@ Public Class ExecutableUpdate
         RaiseEvent DownloadProgressChanged(sender, e.ProgressPercentage)
     End Sub
     Private Sub ThreadDownloadFile_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles ThreadDownloadFile.RunWorkerCompleted
-        If Not e.Result Is Nothing Then
+        If Not e.Result Is Nothing AndAlso Not _abortDownload Then
             OnDownloadSucceeded(CType(e.Result, Byte()))
         Else
             If Not _abortDownload Then
