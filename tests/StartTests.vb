@@ -10,6 +10,9 @@ Public Class StartTests
     End Function
 
     Friend Shared Function StartForm() As Form1
+        ' The update infos are asked of this machine, where no server answers
+        Directory.CreateDirectory(GlobalPath("PRODUCT_PATH"))
+        Call New PrivateProfile(GlobalPath("CONFIG_FILE_PATH")).WriteString("DEBUG", "UpdateInfosUrl", "http://127.0.0.1:9/")
         Dim form As New Form1()
         form.Show()
         Application.DoEvents()
@@ -19,7 +22,7 @@ Public Class StartTests
     <Fact>
     Public Sub StartMakesFoldersAndLogAndExitKeepsTheWindowPlace()
         Dim form As Form1 = StartForm()
-        For Each folder As String In {"PRODUCT_PATH", "MAP_PATH", "REMOTE_DEVICE_PATH", "REMOTE_DEVICE_FAVOURITES_PATH"}
+        For Each folder As String In {"MAP_PATH", "REMOTE_DEVICE_PATH", "REMOTE_DEVICE_FAVOURITES_PATH"}
             Assert.True(Directory.Exists(GlobalPath(folder)), folder)
         Next
         form.Bounds = New Rectangle(100, 120, 900, 600)
