@@ -58,11 +58,15 @@ Partial Public Class PanelTrackManager
         _toolStripMarkerMagnetic1 = New ToolStripMarkerMagnetic
         _toolStripTrack1 = New ToolStripTrack
 
-        ToolStripContainer1.TopToolStripPanel.Join(_toolStripTrack1)
-        ToolStripContainer1.TopToolStripPanel.Join(_toolStripMarkerMagnetic1)
-        ToolStripContainer1.TopToolStripPanel.Join(_toolStripMarkerGPS1)
+        ' Windows puts each joined strip first in the row and Mono last, so they are joined in the
+        ' order they show. Under Mono a shown strip resized while the panel places it is drawn at
+        ' 0,0, so they are sized (or hidden) first.
+        For Each strip As ToolStrip In {_toolStripMarkerMagnetic1, _toolStripMarkerGPS1, _toolStripMap1} : strip.Width = strip.PreferredSize.Width : Next
+        _toolStripTrack1.Visible = False
         ToolStripContainer1.TopToolStripPanel.Join(_toolStripMap1)
-
+        ToolStripContainer1.TopToolStripPanel.Join(_toolStripMarkerGPS1)
+        ToolStripContainer1.TopToolStripPanel.Join(_toolStripMarkerMagnetic1)
+        ToolStripContainer1.TopToolStripPanel.Join(_toolStripTrack1)
 
         AddHandler _toolStripMap1.TrackWidthChanged, AddressOf ToolStripMap1_TrackWidthChanged
         AddHandler _toolStripMap1.TrackOrientationChanged, AddressOf ToolStripMap1_TrackOrientationChanged
@@ -165,12 +169,15 @@ Partial Public Class PanelTrackManager
             End Try
 
             ' This covers both an explicit Nothing and a failure while loading, leaving every
-            ' strip and save item disabled.
-            If SelectedMapFile Is Nothing Then
+            ' strip and save item disabled. A map without a track (KML with no trace) only
+            ' empties the view, so neither the view nor OnSave keeps the previous map's markers.
+            If SelectedMapFile Is Nothing OrElse Not SelectedMapFile.TrackCoordinateBounds.Valid Then
                 BoxMapTrackManager1.TrackCoordinateList = Nothing
                 BoxMapTrackManager1.MarkerGpsList = Nothing
                 _toolStripMap1.Enabled = False
                 _toolStripMarkerGPS1.Enabled = False
+            End If
+            If SelectedMapFile Is Nothing Then
                 _toolStripMarkerMagnetic1.Enabled = False
                 _toolStripTrack1.Visible = False
                 ToolStripMenuItemFileSave.Enabled = False

@@ -39,8 +39,8 @@ Public Class ToolStripMap
         Set(ByVal value As Double)
             Try
                 ' value.ToString has to equal an item's text. A fractional width such as 10.5
-                ' matches no item.
-                ToolStripComboBoxTrackWidth.SelectedItem = value.ToString
+                ' matches no item and keeps the current one (the width of a new map is 0).
+                If ToolStripComboBoxTrackWidth.Items.Contains(value.ToString) Then ToolStripComboBoxTrackWidth.SelectedItem = value.ToString
             Catch ex As Exception
                 ' On an exception the first item is selected, which is a width of 2.
                 ToolStripComboBoxTrackWidth.SelectedIndex = 0
@@ -59,8 +59,8 @@ Public Class ToolStripMap
         End Get
         Set(ByVal value As Integer)
             Try
-                ' Only 0, 90, 180 and 270 match an item; 45 matches none.
-                ToolStripComboBoxTrackOrientation.SelectedItem = value.ToString
+                ' Only 0, 90, 180 and 270 match an item; 45 matches none and keeps the current one.
+                If ToolStripComboBoxTrackOrientation.Items.Contains(value.ToString) Then ToolStripComboBoxTrackOrientation.SelectedItem = value.ToString
             Catch ex As Exception
                 ' On an exception the first item is selected, which is orientation 0.
                 ToolStripComboBoxTrackOrientation.SelectedIndex = 0

@@ -46,7 +46,8 @@ Partial Public Class ToolStripTrack : Inherits ToolStrip
             ' while the ranges and checkbox are reset below.
             Me.InputTrackCoordinateList = Nothing
             ' Null or lists of two or fewer points leave the controls as they were and raise no
-            ' event; the getter keeps returning the previous output.
+            ' event; the getter returns that list as it is.
+            Me.OutputTrackCoordinateList = If(value, New List(Of GeoCoordinate))
             If Not value Is Nothing AndAlso value.Count > 2 Then
                 Me.CheckBoxJoinStartEnd.Checked = value.First = value.Last
                 ' Start stops two short of the end so at least two points remain, e.g. 10 points
@@ -107,6 +108,9 @@ Partial Public Class ToolStripTrack : Inherits ToolStrip
 
         ' The designer adds only the labels and combo; the strip is rebuilt so the NumericUpDowns
         ' and checkbox, plain controls, sit in it through ToolStripControlHost.
+        ' Under Mono a hosted NumericUpDown is sized to its spin buttons only, hiding the value.
+        Me.NumericUpDownCoordinateStart.MinimumSize = Me.NumericUpDownCoordinateStart.Size
+        Me.NumericUpDownCoordinateCount.MinimumSize = Me.NumericUpDownCoordinateStart.Size
         Me.Items.Clear()
         Me.Items.AddRange(New ToolStripItem() { _
             Me.ToolStripLabelTrackFilter, _
@@ -167,7 +171,7 @@ Partial Public Class ToolStripTrack : Inherits ToolStrip
             If Me.CheckBoxJoinStartEnd.Checked And Not (OutputTrackCoordinateList.First = OutputTrackCoordinateList.Last) Then
                 Me.OutputTrackCoordinateList.Add(OutputTrackCoordinateList.First)
             ElseIf (Not Me.CheckBoxJoinStartEnd.Checked) And OutputTrackCoordinateList.First = OutputTrackCoordinateList.Last Then
-                Me.OutputTrackCoordinateList.Remove(OutputTrackCoordinateList.Last)
+                Me.OutputTrackCoordinateList.RemoveAt(OutputTrackCoordinateList.Count - 1)
             End If
             ' Smoothing runs after the loop is closed or opened, so the closing point is part of
             ' what RoundCorner receives.

@@ -122,7 +122,8 @@ Public Class BoxMap
 
             Dim rslt As New List(Of GpsMarker)
             For Each mark As BoxMarker In Controls.OfType(Of BoxMarker)()
-                rslt.Add(mark.Marker)
+                ' Copies, so a list handed out (and kept by a saved map) does not follow later drags.
+                rslt.Add(New GpsMarker(mark.Type, mark.Number, mark.Coordinate))
             Next
 
             rslt.Sort(Function(x As GpsMarker, y As GpsMarker) x.Number - y.Number)
