@@ -213,7 +213,7 @@ Public Class FormTransparent
           g.PixelOffsetMode = PixelOffsetMode.HighQuality
           g.SmoothingMode = SmoothingMode.HighQuality
 
-          ' OnPaintBackground is a no-op, so any pixel OnPaint leaves untouched stays transparent.
+          ' OnPaintBackground only clears, so any pixel OnPaint leaves untouched stays transparent.
           OnPaintBackground(New PaintEventArgs(g, Me.ClientRectangle))
           OnPaint(New PaintEventArgs(g, Me.ClientRectangle))
         End Using
@@ -227,7 +227,8 @@ Public Class FormTransparent
         Dim tmpLocation As Point = MyBase.Location
         ' The window's own screen position is passed back as the destination, so only the content
         ' changes, not the position.
-        UpdateLayeredWindow(Me.Handle, screenDC, tmpLocation, _renderingBitmap.Size, memDC, Point.Empty, 0, blend, ULW_ALPHA)
+        ' Where layered windows are not available (under Mono), the window paints through OnPaint.
+        If Not UpdateLayeredWindow(Me.Handle, screenDC, tmpLocation, _renderingBitmap.Size, memDC, Point.Empty, 0, blend, ULW_ALPHA) Then MyBase.Invalidate()
         MyBase.Location = tmpLocation
       End If
     Catch ex As Exception
@@ -301,8 +302,19 @@ Public Class FormTransparent
     End If
   End Sub
 
+  ''' <summary>
+  ''' Where the wheel reaches the form itself (under Mono, the window under the pointer gets it), it
+  ''' is handed on as the owner's wheel would be.
+  ''' </summary>
+  Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
+    MyBase.OnMouseWheel(e)
+    RaiseEvent MouseWheel(Me, e)
+  End Sub
+
   Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
-    'do nothing!
+    ' Only clears: a layered frame stays transparent where OnPaint draws nothing, and a window
+    ' painted through OnPaint (under Mono) loses the previous frame.
+    e.Graphics.Clear(Color.Transparent)
   End Sub
 
   ''' <summary>
@@ -314,7 +326,9 @@ Public Class FormTransparent
       Const WS_EX_LAYERED As Integer = &H80000
 
       Dim cp As CreateParams = MyBase.CreateParams
-      cp.Style = cp.Style Or WS_CHILD
+      ' Without a desktop window handle (under Mono), a child of no window would be parked
+      ' hidden: it stays top-level.
+      cp.Style = cp.Style Or If(GetDesktopWindow() = IntPtr.Zero, 0, WS_CHILD)
       cp.ExStyle = cp.ExStyle Or WS_EX_LAYERED
       cp.Parent = GetDesktopWindow()
       Return cp

@@ -163,7 +163,8 @@ Public Class MediaPlayerBar
 #Region "Player Events"
 
     Private Sub Player_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles _owner.LostFocus
-        Me.Hide()
+        ' Under Mono, showing the bar gives it the focus: that does not hide it.
+        If Not Me.ContainsFocus Then Me.Hide()
     End Sub
 
     Private Sub Player_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles _owner.SizeChanged
@@ -301,6 +302,8 @@ Public Class MediaPlayerBar
             Me.Opacity -= 0.15
         Else
             Me.TimerOpacity.Enabled = False
+            ' Hidden too, where the opacity is not drawn (no compositing under X11).
+            Me.Hide()
         End If
     End Sub
 
@@ -327,7 +330,10 @@ Public Class MediaPlayerBar
         Me.TimerOpacity.Enabled = False
         If Not Me.Visible Then
             ' The owner is passed only when showing from hidden. A visible bar is just moved.
+            Dim ownerFocused As Boolean = _owner.Focused
             MyBase.Show(_owner)
+            ' Under Mono, showing a form focuses it: the focus goes back to the player.
+            If ownerFocused And Not _owner.Focused Then _owner.Focus()
         End If
         Dim ownerRect As System.Drawing.Rectangle = _owner.RectangleToScreen(_owner.ClientRectangle)
         ' The position is recomputed on every show because the owner may have moved or resized
@@ -371,7 +377,9 @@ Public Class MediaPlayerBar
 
             ' The whole style is replaced, so the bar gets no caption or border styles from the
             ' base form.
-            cp.Style = WS_CHILD Or WS_CLIPSIBLINGS
+            ' Without a desktop window handle (under Mono), a child of no window would be parked
+            ' hidden: the bar stays top-level.
+            cp.Style = If(GetDesktopWindow() = IntPtr.Zero, 0, WS_CHILD) Or WS_CLIPSIBLINGS
             ' Opacity below 1 (PANEL_OPACITY and the fade) depends on the layered extended style,
             ' so this mask must keep that bit.
             cp.ExStyle = cp.ExStyle And (&H80000) 'ne conserve que le style extension layered.

@@ -120,6 +120,7 @@ Public Class PanelVideoPerf
         ' Button toolstrip menu items
         ToolStripButtonVideoFile1.Text = ResourceManager.GetText("video", "video_selection")
         ToolStripButtonVideoFile1.ToolTipText = ResourceManager.GetText("video", "video_selection_tip")
+        ToolStripButtonVideoFile1.DialogOpenVideoFile = _dialogOpenVideoFile
         ToolStripButtonExplorerMap1.Text = ResourceManager.GetText("map", "map_selection")
         ToolStripButtonExplorerMap1.ToolTipText = ResourceManager.GetText("map", "map_selection_tip")
         ToolStripButtonChronoType1.Text = ResourceManager.GetText("chrono", "chrono_selection")
@@ -839,7 +840,7 @@ Public Class PanelVideoPerf
 
             ' Valeurs pour les jauges
             accel = lowPassFilterAccel.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Accel, direction)
-            accelY = 0
+            accelY = lowPassFilterAccelY.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).AccelY, direction)
 
             speed = lowPassFilterSpeed.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Speed, direction)
 

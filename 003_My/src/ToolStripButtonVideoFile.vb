@@ -15,8 +15,9 @@ Public Class ToolStripButtonVideoFile
     ''' <summary>   Item of the selected video; Nothing when no video is selected. </summary>
     Private _toolStripItemVideo As ToolStripMenuItem = Nothing
 
-    ''' <summary>   Video open dialog. </summary>
-    Private _dialogOpenVideoFile As New OpenFileDialog
+    ''' <summary>   Video open dialog, given by the panel that holds the button. </summary>
+    <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
+    Public Property DialogOpenVideoFile As OpenFileDialog
 
     ''' <summary>   Gets or sets the selected video file path (String.Empty for none). </summary>
     ''' <value> The selected video file path. </value>
@@ -77,6 +78,8 @@ Public Class ToolStripButtonVideoFile
             ' The open item is never kept as the selection: the video item is selected again
             ' before browsing.
             SelectedItem = _toolStripItemVideo
+            ' The menu is closed first, so it is not left open over the dialog.
+            HideDropDown()
             OpenVideoFile()
             Exit Sub
         End If
@@ -87,15 +90,15 @@ Public Class ToolStripButtonVideoFile
 
     ''' <summary>   Shows the open dialog and selects the chosen video. </summary>
     Private Sub OpenVideoFile()
-        _dialogOpenVideoFile.Title = ResourceManager.GetText("file_system", "open")
-        _dialogOpenVideoFile.InitialDirectory = If(_selectedFile.Equals(String.Empty), Environment.GetFolderPath(Environment.SpecialFolder.MyVideos), IO.Path.GetDirectoryName(_selectedFile))
-        _dialogOpenVideoFile.Filter = ResourceManager.GetText("file_system", "video_file_filter", "|*.avi;*.mp4;*.mov;*.wmv;*.mpg;*.mpeg;*.mts;*.mkv")
-        _dialogOpenVideoFile.FileName = String.Empty
+        DialogOpenVideoFile.Title = ResourceManager.GetText("file_system", "open")
+        DialogOpenVideoFile.InitialDirectory = If(_selectedFile.Equals(String.Empty), Environment.GetFolderPath(Environment.SpecialFolder.MyVideos), IO.Path.GetDirectoryName(_selectedFile))
+        DialogOpenVideoFile.Filter = ResourceManager.GetText("file_system", "video_file_filter", "|*.avi;*.mp4;*.mov;*.wmv;*.mpg;*.mpeg;*.mts;*.mkv")
+        DialogOpenVideoFile.FileName = String.Empty
 
-        If _dialogOpenVideoFile.ShowDialog(Owner) <> DialogResult.OK Then Exit Sub
-        If _dialogOpenVideoFile.FileName.PathEquals(_selectedFile) Then Exit Sub
+        If DialogOpenVideoFile.ShowDialog(Owner) <> DialogResult.OK Then Exit Sub
+        If DialogOpenVideoFile.FileName.PathEquals(_selectedFile) Then Exit Sub
 
-        SelectedFile = _dialogOpenVideoFile.FileName
+        SelectedFile = DialogOpenVideoFile.FileName
         RaiseEvent SelectedVideoChanged(Me, _selectedFile)
     End Sub
 
