@@ -111,6 +111,7 @@ Public Class FormTransparent
       If Not _owner Is value Then
         If Not _owner Is Nothing Then
           RemoveHandler _owner.LocationChanged, New EventHandler(AddressOf owner_LocationChanged)
+          RemoveHandler _owner.VisibleChanged, New EventHandler(AddressOf owner_VisibleChanged)
         End If
 
         _owner = value
@@ -118,6 +119,7 @@ Public Class FormTransparent
         _ownerLocation = value.PointToScreen(Point.Empty)
 
         AddHandler _owner.LocationChanged, New EventHandler(AddressOf owner_LocationChanged)
+        AddHandler _owner.VisibleChanged, New EventHandler(AddressOf owner_VisibleChanged)
 
         If Not MyBase.Owner Is Nothing Then
           RemoveHandler MyBase.Owner.LocationChanged, New EventHandler(AddressOf owner_LocationChanged)
@@ -284,6 +286,20 @@ Public Class FormTransparent
       _stateRestore = False
       _timerRestore.Interval = 250
       _timerRestore.Start()
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' The window is hidden with its owner control (a hidden panel) and shown again as it was, so
+  ''' Visible keeps the user's choice.
+  ''' </summary>
+  Private Sub owner_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs)
+    If Not _owner.Visible Then
+      MyBase.Hide()
+    ElseIf _visible Then
+      Dim tmpLocation As Point = MyBase.Location
+      MyBase.Show()
+      MyBase.Location = tmpLocation
     End If
   End Sub
 

@@ -1182,6 +1182,9 @@ Public Class PanelVideoPerf
 
     Public Shadows Sub Hide()
 
+        ' The gauges follow the player (Show makes it visible again)
+        MediaPlayer1.Visible = False
+
         ToolStripMenuItemFileOpen.ShortcutKeys = Keys.None
         ToolStripMenuItemFileSave.ShortcutKeys = Keys.None
         ToolStripMenuItemFileSaveAs.ShortcutKeys = Keys.None
