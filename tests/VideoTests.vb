@@ -129,7 +129,13 @@ Public Class VideoTests
         speed = GaugeOf(Of GaugeSpeed)(panel)
         Assert.Equal({1.3F, 0.25F, 0.4F}, {speed.Scale, speed.LocationRatio.X, speed.LocationRatio.Y})
         Assert.True(speed.Visible)
-        panel.FindForm().Close()
+        ' The gauge's window hides with the panel, and comes back with it, still shown by choice
+        Dim form As Form1 = panel.FindForm()
+        CType(StartTests.Member(form, "ToolStripButtonTrackManager"), ToolStripButton).PerformClick()
+        Assert.Equal({False, True}, {CType(speed, Form).Visible, speed.Visible})
+        CType(StartTests.Member(form, "ToolStripButtonVideoPerf"), ToolStripButton).PerformClick()
+        Assert.True(CType(speed, Form).Visible)
+        form.Close()
     End Sub
 
     <Fact>
