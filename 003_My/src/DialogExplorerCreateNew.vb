@@ -24,6 +24,8 @@ Public Class DialogExplorerCreateNew
       dlg.Text = Caption
       dlg.TextBoxFileName.Text = Name
       dlg.TextBoxFileName.Select()
+      ' Setting the text ran TextChanged, which put the caret at the start: the name is selected again.
+      dlg.TextBoxFileName.SelectAll()
 
       Dim Ret As System.Windows.Forms.DialogResult = dlg.ShowDialog(Owner)
 
@@ -42,7 +44,7 @@ Public Class DialogExplorerCreateNew
       Me.Close()
    End Sub
 
-   Private Sub TextBoxFileName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+   Private Sub TextBoxFileName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxFileName.TextChanged
       Try
          ' cancel all invalid char
          Dim InitialSelectionStart As Integer = TextBoxFileName.SelectionStart
@@ -95,7 +97,7 @@ Public Class DialogExplorerCreateNew
    ''' <summary>
    ''' Any key press hides a tip shown for an earlier invalid entry.
    ''' </summary>
-   Private Sub TextBoxFileName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+   Private Sub TextBoxFileName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxFileName.KeyPress
       ToolTipFileCharacterNotAllowed.Hide(TextBoxFileName)
    End Sub
 End Class

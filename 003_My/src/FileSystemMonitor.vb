@@ -14,6 +14,8 @@ Public Class FileSystemMonitor
 #End Region
     Private Shared Id As Integer = 0
     Private WithEvents _fileSystemWatcher As New FileSystemWatcher
+    ' Under Linux no Changed follows a create or delete: this timer resolves held events instead.
+    Private WithEvents _timerResolve As New System.Timers.Timer(250) With {.AutoReset = False}
     Private _id As Integer = 0
     Private _path As String = String.Empty
     Private _src As String = String.Empty
@@ -49,6 +51,7 @@ Public Class FileSystemMonitor
         End Get
         Set(ByVal Value As System.ComponentModel.ISynchronizeInvoke)
             _fileSystemWatcher.SynchronizingObject = Value
+            _timerResolve.SynchronizingObject = Value
             Try
                 ' Events start only when this is set, so Path must be set first.
                 _fileSystemWatcher.EnableRaisingEvents = True
@@ -83,17 +86,22 @@ Public Class FileSystemMonitor
         ' A second Created before any Changed reports the pending path as Created and replaces it.
         If _dst.Equals(String.Empty) = False Then RaiseEvent Created(Me, _dst)
         _dst = e.FullPath
+        _timerResolve.Stop() : _timerResolve.Start()
     End Sub
     Private Sub _fileSystemWatcher_Deleted(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles _fileSystemWatcher.Deleted
         If e.FullPath.PathContains(Path) = False Then Exit Sub
         If _src.Equals(String.Empty) = False Then RaiseEvent Removed(Me, _src)
         ' Likewise, a second Deleted before any Changed reports the pending path as Removed.
         _src = e.FullPath
+        _timerResolve.Stop() : _timerResolve.Start()
     End Sub
     Private Sub _fileSystemWatcher_Renamed(ByVal sender As Object, ByVal e As System.IO.RenamedEventArgs) Handles _fileSystemWatcher.Renamed
         If e.FullPath.PathContains(Path) = False Then Exit Sub
         ' Renames are reported at once and leave the pending pair untouched.
         RaiseEvent Renamed(Me, e.OldFullPath, e.FullPath)
+    End Sub
+    Private Sub _timerResolve_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles _timerResolve.Elapsed
+        _fileSystemWatcher_Changed(sender, New FileSystemEventArgs(WatcherChangeTypes.Changed, Path, String.Empty))
     End Sub
     Private Sub _fileSystemWatcher_Error(ByVal sender As Object, ByVal e As System.IO.ErrorEventArgs) Handles _fileSystemWatcher.Error
     End Sub

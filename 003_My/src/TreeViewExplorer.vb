@@ -304,6 +304,9 @@ Public Class TreeViewExplorer
         If TypeOf e.Node Is TreeNodeSeparator Then
             CType(e.Node, TreeNodeSeparator).DrawSeparator(e.Graphics)
         Else
+            ' Mono's default drawing writes a selected node in the highlight text colour without
+            ' the highlight behind it (white on white): the row is filled first.
+            If (e.State And TreeNodeStates.Selected) <> 0 Then e.Graphics.FillRectangle(If(Me.Focused, SystemBrushes.Highlight, SystemBrushes.Control), e.Bounds)
             e.DrawDefault = True
         End If
     End Sub
