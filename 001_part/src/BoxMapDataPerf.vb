@@ -41,12 +41,16 @@ Public Class BoxMapDataPerf
     End Sub
 
     Private Sub BoxMapDataPerf_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
+        ' Under Mono the focus passing to the trace, or the pointer going onto the cursor, is no
+        ' real leave: hiding there would loop with the next move.
+        If ClientRectangle.Contains(PointToClient(MousePosition)) Then Exit Sub
         ' Cacher le curseur et le 'tooltip'
         TrackCursor.Hide()
         TipsPerformance1.Hide()
     End Sub
 
     Private Sub BoxMapDataPerf_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+        If ClientRectangle.Contains(PointToClient(MousePosition)) Then Exit Sub
         ' Cacher le curseur et le 'tooltip'
         TrackCursor.Hide()
         TipsPerformance1.Hide()

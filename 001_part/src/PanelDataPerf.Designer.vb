@@ -347,6 +347,7 @@ Partial Class PanelDataPerf
         Me.ToolStripPerf.Location = New System.Drawing.Point(3, 0)
         Me.ToolStripPerf.Name = "ToolStripPerf"
         Me.ToolStripPerf.Size = New System.Drawing.Size(164, 31)
+        Me.ToolStripPerf.Stretch = True
         Me.ToolStripPerf.TabIndex = 1
         '
         'ToolStripButtonExplorerMap1

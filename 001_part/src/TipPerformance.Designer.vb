@@ -77,7 +77,7 @@ Partial Class TipPerformance
         Me.Controls.Add(Me.LabelAccel)
         Me.Controls.Add(Me.LabelCurrentTime)
         Me.Controls.Add(Me.LabelSpeed)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "TipPerformance"
         Me.Opacity = 0.9
         Me.ShowInTaskbar = False

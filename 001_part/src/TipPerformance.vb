@@ -7,11 +7,11 @@ Public Class TipPerformance
     ' Position par défaut du 'tooltip' par rapport à la souris
     Const DEFAULT_POSITION_OFFSET As Integer = 16
     ''' <summary>
-    ''' Starts at (0, 0), so the tooltip sits on the pointer until a screen edge flips it. The
-    ''' offset persists between moves, so a flipped side holds until the opposite edge is reached.
+    ''' Starts below right of the pointer, so the tooltip never sits under it. The offset persists
+    ''' between moves, so a flipped side holds until the opposite edge is reached.
     ''' </summary>
-    Dim PositionOffset As Point
-    Dim LabelAngle As Label
+    Dim PositionOffset As New Point(DEFAULT_POSITION_OFFSET, DEFAULT_POSITION_OFFSET)
+    Dim LabelAngle As New Label With {.AutoSize = True, .Font = New Font("Microsoft Sans Serif", 9.0!), .ForeColor = Color.White}
 
     Private Declare Function CreateRoundRectRgn Lib "gdi32" (ByVal Left As Integer, ByVal Top As Integer, ByVal Height As Integer, ByVal Width As Integer, ByVal WidthEllipse As Integer, ByVal HeightEllipse As Integer) As IntPtr
     Private Declare Function SetWindowRgn Lib "user32" (ByVal hWnd As IntPtr, ByVal hRgn As IntPtr, ByVal bRedraw As Boolean) As Long
@@ -22,7 +22,11 @@ Public Class TipPerformance
         ' window only when going from hidden to visible.
         If Visible Then Exit Sub
 
+        ' Disabled while shown: under Mono a form being shown takes the focus, and the map hides
+        ' the tooltip when it loses the focus.
+        Enabled = False
         MyBase.Show()
+        Enabled = True
 
         ' Rendr les angles arrondis
         SetWindowRgn(Handle, CreateRoundRectRgn(0, 0, Width + 1, Height + 1, 3, 3), True)
@@ -150,9 +154,9 @@ Public Class TipPerformance
     Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams
         Get
             Dim cp As CreateParams = MyBase.CreateParams
-            ' WS_CHILD and WS_CLIPSIBLINGS replace the whole style, dropping the caption and
-            ' border set in the designer.
-            cp.Style = &H40000000 Or &H4000000
+            ' WS_POPUP and WS_CLIPSIBLINGS replace the whole style, dropping the caption and
+            ' border. A child window with no real parent is never shown under Mono.
+            cp.Style = &H80000000 Or &H4000000
             ' Keeps only WS_EX_LAYERED, which Opacity needs.
             cp.ExStyle = cp.ExStyle And &H80000
             ' Parented to the desktop window so that Location is in screen coordinates.

@@ -46,6 +46,12 @@ Public Class BoxMapCursor
         End Set
     End Property
 
+    Protected Overrides Sub OnParentChanged(ByVal e As EventArgs)
+        MyBase.OnParentChanged(e)
+        ' Above the map's trace, as BoxMarker does.
+        BringToFront()
+    End Sub
+
     Protected Overrides Sub OnPaintBackground(ByVal pevent As PaintEventArgs)
         ' do nothing (prevent background painting)
     End Sub

@@ -130,7 +130,8 @@ Public Class DataGridViewChrono
                     ' in LapResults order, before any sort.
                     Me.Rows(bestLap.LapNum).Cells(Me.Columns(TIME_LAP).Index).Style.BackColor = Color.FromArgb(BEST_LAP_COLOR)
                     ' Selecting the row does not set SelectedLap here. RowPostPaint picks it up
-                    ' when the row is painted.
+                    ' when the row is painted. Mono keeps the first row selected beside it.
+                    Me.ClearSelection()
                     Me.Rows(bestLap.LapNum).Selected = True
                     Me.FirstDisplayedScrollingRowIndex = bestLap.LapNum
                 End If
@@ -276,10 +277,10 @@ Public Class DataGridViewChrono
     Private Sub Me_RowPostPaint(sender As Object, e As System.Windows.Forms.DataGridViewRowPostPaintEventArgs) Handles Me.RowPostPaint
         If Me.Rows(e.RowIndex).Selected Then
             ' Offsetting by HorizontalScrollingOffset keeps the outline aligned with the columns
-            ' while scrolled sideways.
+            ' while scrolled sideways. The width is summed here: Mono's GetColumnsWidth gives 0.
             Dim rowRect As Rectangle = New Rectangle(-Me.HorizontalScrollingOffset + 1,
                                                      e.RowBounds.Top,
-                                                     Me.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) - 1,
+                                                     Me.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).Sum(Function(c) c.Width) - 1,
                                                      e.RowBounds.Height - 1)
             e.Graphics.DrawRoundedRectangle(New Pen(Color.FromArgb(124, 162, 206)), rowRect, 2)
             If Not Me.Results Is Nothing Then
@@ -312,7 +313,7 @@ Public Class DataGridViewChrono
     Private Sub DataGridViewChrono_RowPrePaint(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowPrePaintEventArgs) Handles Me.RowPrePaint
         Dim rowRect As Rectangle = New Rectangle(-Me.HorizontalScrollingOffset + 1,
                                                   e.RowBounds.Top,
-                                                  Me.Columns.GetColumnsWidth(DataGridViewElementStates.Visible) - 1,
+                                                  Me.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).Sum(Function(c) c.Width) - 1,
                                                    e.RowBounds.Height - 1)
         ' White is filled first so the area outside the rounded corners shows white.
         e.Graphics.FillRectangle(Brushes.White, rowRect)
