@@ -73,7 +73,7 @@ Public Class DialogVideoEncodingSettings
             If (CheckBoxLogo.Checked) Then
                 ' Returns Nothing when unchecked. Otherwise each call builds a new Bitmap that the
                 ' caller must dispose.
-                Return New Bitmap(My.Resources.ReLogoBlackVideo)
+                Return My.Resources.ReLogoBlackVideo
             End If
             Return Nothing
         End Get

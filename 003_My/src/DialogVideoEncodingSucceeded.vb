@@ -37,8 +37,12 @@ Public Class DialogVideoEncodingSucceeded
 
         If Dlg.DialogResult = DialogVideoEncodingSucceededResult.OpenDestinationDirectory Then
             ' "/select," opens the containing folder with the file highlighted; quotes keep paths
-            ' with spaces whole.
-            Process.Start("explorer.exe", "/select,""" & filePath & """")
+            ' with spaces whole. Elsewhere than Windows, xdg-open opens the folder.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & IO.Path.GetDirectoryName(filePath) & """")
+            Else
+                Process.Start("explorer.exe", "/select,""" & filePath & """")
+            End If
         End If
         Return DialogVideoEncodingSucceededResult.OK
     End Function

@@ -171,6 +171,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
 
                 ' maj des propriétés internes de la jauge (image de fond, taille)
                 g.ShowInternal()
+                g.Refresh()
 
                 ' ajoute la jauge à la liste pour l'encodage
                 _recordGaugeList.Add(g)
