@@ -2,8 +2,6 @@
 ' A plain black control that draws no picture: it keeps the URL, the play state and the position (advancing with
 ' real time while playing, stopping at the end of the media, whose length comes from ffprobe through
 ' ReMedia.FFmpegMediaInfo) and raises the player's events with the player's numeric states.
-Imports System.ComponentModel
-Imports WMPLib
 
 Namespace AxWMPLib
 
@@ -31,7 +29,7 @@ Namespace AxWMPLib
 
     Public Class AxWindowsMediaPlayer
         Inherits Control
-        Implements ISupportInitialize, IWMPControls2, IWMPSettings, IWMPError
+        Implements ISupportInitialize, WMPLib.IWMPControls2, WMPLib.IWMPSettings, WMPLib.IWMPError
 
         Public Event PlayStateChange(ByVal sender As Object, ByVal e As _WMPOCXEvents_PlayStateChangeEvent)
         Public Event MouseMoveEvent(ByVal sender As Object, ByVal e As _WMPOCXEvents_MouseMoveEvent)
@@ -41,7 +39,7 @@ Namespace AxWMPLib
         Private ReadOnly _since As New Stopwatch
         Private ReadOnly _errors As New List(Of ErrorItem)
         Private _url As String = String.Empty
-        Private _state As WMPPlayState = WMPPlayState.wmppsUndefined
+        Private _state As WMPLib.WMPPlayState = WMPLib.WMPPlayState.wmppsUndefined
         Private _duration As Double         ' seconds
         Private _frameTime As Double = 0.04 ' seconds per frame
         Private _position As Double         ' seconds, at the start of _since while playing
@@ -57,9 +55,9 @@ Namespace AxWMPLib
         Public Property Ctlenabled As Boolean = True
         Public Property enableContextMenu As Boolean = True
         Public Property stretchToFit As Boolean
-        Public Property volume As Integer = 50 Implements IWMPSettings.volume
-        Public Property mute As Boolean Implements IWMPSettings.mute
-        Public Property autoStart As Boolean = True Implements IWMPSettings.autoStart
+        Public Property volume As Integer = 50 Implements WMPLib.IWMPSettings.volume
+        Public Property mute As Boolean Implements WMPLib.IWMPSettings.mute
+        Public Property autoStart As Boolean = True Implements WMPLib.IWMPSettings.autoStart
 
         Public ReadOnly Property versionInfo As String
             Get
@@ -67,25 +65,25 @@ Namespace AxWMPLib
             End Get
         End Property
 
-        Public ReadOnly Property settings As IWMPSettings
+        Public ReadOnly Property settings As WMPLib.IWMPSettings
             Get
                 Return Me
             End Get
         End Property
 
-        Public ReadOnly Property Ctlcontrols As IWMPControls
+        Public ReadOnly Property Ctlcontrols As WMPLib.IWMPControls
             Get
                 Return Me
             End Get
         End Property
 
-        Public ReadOnly Property [Error] As IWMPError
+        Public ReadOnly Property [Error] As WMPLib.IWMPError
             Get
                 Return Me
             End Get
         End Property
 
-        Public ReadOnly Property playState As WMPPlayState
+        Public ReadOnly Property playState As WMPLib.WMPPlayState
             Get
                 Return _state
             End Get
@@ -112,7 +110,7 @@ Namespace AxWMPLib
                 If infos.OpenFile(_url) AndAlso infos.Duration.TotalSeconds > 0 Then
                     _duration = infos.Duration.TotalSeconds
                     _frameTime = 1 / infos.FrameRate
-                    SetState(WMPPlayState.wmppsReady)
+                    SetState(WMPLib.WMPPlayState.wmppsReady)
                     If autoStart Then play()
                 Else
                     _errors.Add(New ErrorItem("Cannot open the media: " & _url))
@@ -121,9 +119,9 @@ Namespace AxWMPLib
             End Set
         End Property
 
-        Public Property currentPosition As Double Implements IWMPControls.currentPosition
+        Public Property currentPosition As Double Implements WMPLib.IWMPControls.currentPosition
             Get
-                Return Math.Min(_position + If(_state = WMPPlayState.wmppsPlaying, _since.Elapsed.TotalSeconds, 0), _duration)
+                Return Math.Min(_position + If(_state = WMPLib.WMPPlayState.wmppsPlaying, _since.Elapsed.TotalSeconds, 0), _duration)
             End Get
             Set(ByVal value As Double)
                 _position = Math.Max(0, Math.Min(value, _duration))
@@ -131,13 +129,13 @@ Namespace AxWMPLib
             End Set
         End Property
 
-        Private ReadOnly Property errorCount As Integer Implements IWMPError.errorCount
+        Private ReadOnly Property errorCount As Integer Implements WMPLib.IWMPError.errorCount
             Get
                 Return _errors.Count
             End Get
         End Property
 
-        Private ReadOnly Property Item(ByVal dwIndex As Integer) As IWMPErrorItem Implements IWMPError.Item
+        Private ReadOnly Property Item(ByVal dwIndex As Integer) As WMPLib.IWMPErrorItem Implements WMPLib.IWMPError.Item
             Get
                 Return _errors(dwIndex)
             End Get
@@ -147,39 +145,39 @@ Namespace AxWMPLib
 
 #Region "Controls"
 
-        Public Sub play() Implements IWMPControls.play
-            If _duration <= 0 OrElse _state = WMPPlayState.wmppsPlaying Then Return
+        Public Sub play() Implements WMPLib.IWMPControls.play
+            If _duration <= 0 OrElse _state = WMPLib.WMPPlayState.wmppsPlaying Then Return
             If _position >= _duration Then _position = 0
 
             _since.Restart()
             _clock.Start()
-            SetState(WMPPlayState.wmppsPlaying)
+            SetState(WMPLib.WMPPlayState.wmppsPlaying)
         End Sub
 
-        Public Sub pause() Implements IWMPControls.pause
-            If _state <> WMPPlayState.wmppsPlaying Then Return
+        Public Sub pause() Implements WMPLib.IWMPControls.pause
+            If _state <> WMPLib.WMPPlayState.wmppsPlaying Then Return
 
             _position = currentPosition
             _clock.Stop()
-            SetState(WMPPlayState.wmppsPaused)
+            SetState(WMPLib.WMPPlayState.wmppsPaused)
         End Sub
 
-        Public Sub [stop]() Implements IWMPControls.stop
+        Public Sub [stop]() Implements WMPLib.IWMPControls.stop
             _clock.Stop()
             _position = 0
-            SetState(WMPPlayState.wmppsStopped)
+            SetState(WMPLib.WMPPlayState.wmppsStopped)
         End Sub
 
         ''' <summary>
         ''' Pauses and moves lStep frames.
         ''' </summary>
-        Public Sub [step](ByVal lStep As Integer) Implements IWMPControls2.step
+        Public Sub [step](ByVal lStep As Integer) Implements WMPLib.IWMPControls2.step
             If _duration <= 0 Then Return
             pause()
             currentPosition = currentPosition + lStep * _frameTime
         End Sub
 
-        Private Sub SetState(ByVal value As WMPPlayState)
+        Private Sub SetState(ByVal value As WMPLib.WMPPlayState)
             If _state = value Then Return
             _state = value
             RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent(value))
@@ -191,8 +189,8 @@ Namespace AxWMPLib
             ' End of the media: the player reports MediaEnded, then Stopped at position 0.
             _clock.Stop()
             _position = 0
-            SetState(WMPPlayState.wmppsMediaEnded)
-            SetState(WMPPlayState.wmppsStopped)
+            SetState(WMPLib.WMPPlayState.wmppsMediaEnded)
+            SetState(WMPLib.WMPPlayState.wmppsStopped)
         End Sub
 
 #End Region
@@ -233,7 +231,7 @@ Namespace AxWMPLib
         End Sub
 
         Private Class ErrorItem
-            Implements IWMPErrorItem
+            Implements WMPLib.IWMPErrorItem
 
             Private ReadOnly _description As String
 
@@ -241,13 +239,13 @@ Namespace AxWMPLib
                 _description = description
             End Sub
 
-            Public ReadOnly Property errorCode As Integer Implements IWMPErrorItem.errorCode
+            Public ReadOnly Property errorCode As Integer Implements WMPLib.IWMPErrorItem.errorCode
                 Get
                     Return -1
                 End Get
             End Property
 
-            Public ReadOnly Property errorDescription As String Implements IWMPErrorItem.errorDescription
+            Public ReadOnly Property errorDescription As String Implements WMPLib.IWMPErrorItem.errorDescription
                 Get
                     Return _description
                 End Get

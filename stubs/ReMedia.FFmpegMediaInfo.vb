@@ -1,6 +1,5 @@
 ' Stand-in for ReMedia's FFmpegMediaInfo, FFmpegStreamType and Log (a media library not to be had here).
 ' The media properties are read by Debian's ffprobe.
-Imports System.Globalization
 
 Namespace ReMedia
 

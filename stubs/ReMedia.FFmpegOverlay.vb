@@ -1,9 +1,6 @@
 ' Stand-in for ReMedia's FFmpegOverlay (a media library not to be had here). Debian's ffmpeg decodes the range
 ' into raw BGRA frames on a pipe; each frame is handed to the caller (FrameChanged) to be drawn on, then written
 ' to a second ffmpeg that scales it by the zoom and encodes it with the source's audio of the same range.
-Imports System.Drawing.Imaging
-Imports System.Globalization
-Imports System.Runtime.InteropServices
 
 Namespace ReMedia
 

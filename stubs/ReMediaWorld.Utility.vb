@@ -1,7 +1,5 @@
 ' Stand-in for ReMediaWorld.Utility (a drawing helper library not to be had here): rounded rectangles,
 ' outlined text, bitmap resizing and rounding, and suspending a control's drawing.
-Imports System.Drawing.Drawing2D
-Imports System.Runtime.CompilerServices
 
 Namespace ReMediaWorld.Utility
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ' The tests start forms of one program: they run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class ExplorerTests
     Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ExplorerTests", Guid.NewGuid().ToString("N"))).FullName
 

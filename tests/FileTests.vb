@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class FileTests
     Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "FileTests", Guid.NewGuid().ToString("N"))).FullName
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class RecordTests
     Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "RecordTests", Guid.NewGuid().ToString("N"))).FullName
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class StartTests
     Friend Shared Function Member(ByVal obj As Object, ByVal name As String) As Object
         Return obj.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(obj)

@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ' Update check and download (J28), firmware update (J30), queued downloads (J31), against a
 ' loopback HTTP server started by each test.
 Public Class UpdateTests
@@ -18,7 +16,7 @@ Public Class UpdateTests
         _listener.Prefixes.Add(_url)
         _listener.Start()
         Directory.CreateDirectory(_dir)
-        Dim server As New Thread(AddressOf Serve) With {.IsBackground = True}
+        Dim server As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
         server.Start()
     End Sub
 
@@ -60,14 +58,14 @@ Public Class UpdateTests
     ' The workers post their events to the context of the thread that starts them: start them
     ' outside any, so the events reach the waiting test.
     Private Shared Sub Start(work As Action)
-        Dim old As SynchronizationContext = SynchronizationContext.Current
-        SynchronizationContext.SetSynchronizationContext(Nothing)
+        Dim old As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
         work()
-        SynchronizationContext.SetSynchronizationContext(old)
+        Threading.SynchronizationContext.SetSynchronizationContext(old)
     End Sub
 
     Private Shared Function InfosOf(update As ExecutableUpdate, product As String) As UpdateFileInfos
-        Dim infos As UpdateFileInfos = Nothing, done As New ManualResetEventSlim
+        Dim infos As UpdateFileInfos = Nothing, done As New Threading.ManualResetEventSlim
         AddHandler update.FileInfosCompleted, Sub(s, value)
                                                   infos = value
                                                   done.Set()
@@ -81,7 +79,7 @@ Public Class UpdateTests
     Public Sub ApplicationUpdateReadsTheProductInfosAndWritesTheDownload()
         _files("new.bin") = {1, 2, 3, 250}
         ServeInfos(Item("Other", "other.bin", "9.0"), Item("TrackDataAcq", "new.bin", "1.1.0.0"))
-        Dim update As New ApplicationUpdate(), done As New ManualResetEventSlim, dest As String = Path.Combine(_dir, "new.bin")
+        Dim update As New ApplicationUpdate(), done As New Threading.ManualResetEventSlim, dest As String = Path.Combine(_dir, "new.bin")
         Dim infos As UpdateFileInfos = InfosOf(update, "TrackDataAcq")
         Assert.Equal({"new.bin", "1.1.0.0", _url & "new.bin"}, {infos.Name, infos.Version, infos.Uri})
         AddHandler update.DownloadSucceeded, Sub(s) done.Set()
@@ -95,7 +93,7 @@ Public Class UpdateTests
         _files("new.bin") = {1, 2, 3}
         ServeInfos(Item("TrackDataAcq", "new.bin", "1.1.0.0"))
         Dim update As New ApplicationUpdate(), dest As String = Path.Combine(_dir, "new.bin")
-        Dim read As New ManualResetEventSlim, failed As New ManualResetEventSlim, ended As Integer = 0
+        Dim read As New Threading.ManualResetEventSlim, failed As New Threading.ManualResetEventSlim, ended As Integer = 0
         InfosOf(update, "TrackDataAcq")
         AddHandler update.DownloadProgressChanged, Sub(s, value) If value = 100 Then read.Set()
         AddHandler update.DownloadSucceeded, Sub(s) ended += 1
@@ -107,7 +105,7 @@ Public Class UpdateTests
         Start(Sub() update.DownloadFile(dest))
         Assert.True(read.Wait(10000))
         update.AbortDownload()
-        Thread.Sleep(3000)
+        Threading.Thread.Sleep(3000)
         Assert.Equal(0, ended)
         Assert.False(File.Exists(dest))
         ' A download the server refuses is reported as failed
@@ -121,7 +119,7 @@ Public Class UpdateTests
     Public Sub FirmwareDownloadIsSavedAsAFirmwareFile()
         _files("fw.bin") = {9, 8, 7}
         ServeInfos(Item("Firmware", "fw.bin", "2.0"))
-        Dim update As New FirmwareUpdate(), done As New ManualResetEventSlim, dest As String = Path.Combine(_dir, "fw.upd")
+        Dim update As New FirmwareUpdate(), done As New Threading.ManualResetEventSlim, dest As String = Path.Combine(_dir, "fw.upd")
         InfosOf(update, "Firmware")
         AddHandler update.DownloadSucceeded, Sub(s) done.Set()
         Start(Sub() update.DownloadFile(dest))
@@ -137,7 +135,7 @@ Public Class UpdateTests
         Dim a As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".a"), b As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".b")
         _files("a") = {1, 1}
         _files("b") = {2, 2, 2}
-        Dim http As New HttpCommunication(), seen As New List(Of String), done As New CountdownEvent(2), progress As Integer
+        Dim http As New HttpCommunication(), seen As New List(Of String), done As New Threading.CountdownEvent(2), progress As Integer
         AddHandler http.DownloadProgressChanged, Sub(value) progress = value
         AddHandler http.DownloadCompleted, Sub()
                                                seen.Add(File.Exists(a) & " " & File.Exists(b))

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class VideoTests
     Private Shared ReadOnly _video As String = MakeVideo()
 
