@@ -56,7 +56,6 @@ Namespace AxWMPLib
         Public Property enableContextMenu As Boolean = True
         Public Property stretchToFit As Boolean
         Public Property volume As Integer = 50 Implements WMPLib.IWMPSettings.volume
-        Public Property mute As Boolean Implements WMPLib.IWMPSettings.mute
         Public Property autoStart As Boolean = True Implements WMPLib.IWMPSettings.autoStart
 
         Public ReadOnly Property versionInfo As String
@@ -238,12 +237,6 @@ Namespace AxWMPLib
             Public Sub New(ByVal description As String)
                 _description = description
             End Sub
-
-            Public ReadOnly Property errorCode As Integer Implements WMPLib.IWMPErrorItem.errorCode
-                Get
-                    Return -1
-                End Get
-            End Property
 
             Public ReadOnly Property errorDescription As String Implements WMPLib.IWMPErrorItem.errorDescription
                 Get

@@ -26,12 +26,6 @@ Namespace DotNetMatrix
             End Get
         End Property
 
-        Default Friend ReadOnly Property Item(ByVal row As Integer, ByVal column As Integer) As Double
-            Get
-                Return _a(row, column)
-            End Get
-        End Property
-
         Public Shared Function Identity(ByVal size As Integer) As Matrix
             Dim m As New Matrix(size, size)
             For i As Integer = 0 To size - 1

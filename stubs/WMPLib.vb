@@ -28,12 +28,10 @@ Namespace WMPLib
 
     Public Interface IWMPSettings
         Property volume As Integer
-        Property mute As Boolean
         Property autoStart As Boolean
     End Interface
 
     Public Interface IWMPErrorItem
-        ReadOnly Property errorCode As Integer
         ReadOnly Property errorDescription As String
     End Interface
 

@@ -154,9 +154,10 @@ Public Class TipPerformance
     Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams
         Get
             Dim cp As CreateParams = MyBase.CreateParams
-            ' WS_POPUP and WS_CLIPSIBLINGS replace the whole style, dropping the caption and
-            ' border. A child window with no real parent is never shown under Mono.
-            cp.Style = &H80000000 Or &H4000000
+            ' WS_CHILD and WS_CLIPSIBLINGS replace the whole style, dropping the caption and
+            ' border. Without a desktop window handle (under Mono), a child of no window is never
+            ' shown: the tooltip is a popup there.
+            cp.Style = If(GetDesktopWindow() = IntPtr.Zero, &H80000000, &H40000000) Or &H4000000
             ' Keeps only WS_EX_LAYERED, which Opacity needs.
             cp.ExStyle = cp.ExStyle And &H80000
             ' Parented to the desktop window so that Location is in screen coordinates.

@@ -80,7 +80,7 @@ Public Class Form1
         AddHandler Me.PanelVideoPerf1.ToolStripMenuItemHelp.Click, AddressOf ToolStripMenuItemAbout_Click
 
         ' On affiche le PanelTrackManager
-        ShowPanel(ToolStripButtonTrackManager)
+        Me.ToolStripButtonTrackManager.PerformClick()
 
         ' Restore window state
         RestoreWindowDisposition()
@@ -125,7 +125,7 @@ Public Class Form1
     End Sub
 
     ''' <summary>Shows the panel of the button, through the panels' own Show and Hide, which move the shortcut keys</summary>
-    Private Sub ShowPanel(ByVal sender As Object, Optional ByVal e As EventArgs = Nothing) Handles ToolStripButtonTrackManager.Click, ToolStripButtonDataPerf.Click, ToolStripButtonVideoPerf.Click
+    Private Sub ToolStripButtonPanel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButtonTrackManager.Click, ToolStripButtonDataPerf.Click, ToolStripButtonVideoPerf.Click
         If sender IsNot ToolStripButtonTrackManager Then Me.PanelTrackManager1.Hide()
         If sender IsNot ToolStripButtonDataPerf Then Me.PanelDataPerf1.Hide()
         If sender IsNot ToolStripButtonVideoPerf Then Me.PanelVideoPerf1.Hide()

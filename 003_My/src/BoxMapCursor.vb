@@ -6,8 +6,6 @@
 Public Class BoxMapCursor
     Inherits Control
 
-    Private _image As Image
-
     Public Sub New()
         SetStyle(ControlStyles.SupportsTransparentBackColor Or ControlStyles.UserPaint Or ControlStyles.OptimizedDoubleBuffer, True)
         Visible = False
@@ -25,12 +23,10 @@ Public Class BoxMapCursor
 
     Public Property Image() As Image
         Get
-            Return _image
+            Return Me.BackgroundImage
         End Get
         Set(ByVal value As Image)
-            _image = value
-            Me.BackgroundImage = _image
-            Invalidate()
+            Me.BackgroundImage = value
         End Set
     End Property
 

@@ -103,8 +103,7 @@ Public Class GaugeMap
         _trackPoints = New PointF() {}
         If _map Is Nothing Then Return
 
-        Dim coordinateList As List(Of Gps.GeoCoordinate) = _map.TrackCoordinateList
-        Dim bounds As New Gps.GeoBounds(coordinateList)
+        Dim bounds As Gps.GeoBounds = _map.TrackCoordinateBounds
         Dim areaSize As New Size(CInt(Me.Width * (1 - 2 * MAP_MARGIN_COEF)), CInt(Me.Height * (1 - 2 * MAP_MARGIN_COEF)))
         If Not bounds.Valid Or areaSize.Width <= 0 Or areaSize.Height <= 0 Then Return
 
@@ -115,7 +114,7 @@ Public Class GaugeMap
         bounds = bounds.Inflate(marginNorthSouth / 2.0, marginWestEast / 2.0)
 
         _geoGraphics = New GeoGraphics(areaSize, bounds, 0)
-        _trackPoints = coordinateList.Select(Function(c) Me.GetPoint(c)).ToArray()
+        _trackPoints = _map.TrackCoordinateList.Select(Function(c) Me.GetPoint(c)).ToArray()
     End Sub
 
     Private Function GetPoint(ByVal coordinate As Gps.GeoCoordinate) As PointF
