@@ -27,8 +27,9 @@ Public Class ApplicationUpdate
                 writer.Write(binData)
             Catch ex As Exception
                 Throw New Exception("Download file write error")
+            Finally
+                writer.Close()
             End Try
-            writer.Close()
 
             OnDownloadSucceeded()
 

@@ -62,8 +62,10 @@ Public Class BoxGeoScale
 #Region "Private methods"
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-        e.Graphics.DrawString(_text, Me.Font, New SolidBrush(Me.ForeColor), BORDER_WIDTH, BORDER_HEIGHT)
-        e.Graphics.DrawLines(New Pen(New SolidBrush(Me.ForeColor), 1), Me._scalePoints)
+        Using brush As New SolidBrush(Me.ForeColor), pen As New Pen(Me.ForeColor, 1)
+            e.Graphics.DrawString(_text, Me.Font, brush, BORDER_WIDTH, BORDER_HEIGHT)
+            e.Graphics.DrawLines(pen, Me._scalePoints)
+        End Using
     End Sub
 
     Private Sub BoxGeoScale_LocationChanged(sender As Object, e As EventArgs) Handles MyBase.LocationChanged

@@ -144,7 +144,9 @@ Public Class BoxMap
 
             ' Clean markers
             Do Until Controls.OfType(Of BoxMarker)().Count = 0
-                Controls.Remove(Controls.OfType(Of BoxMarker)().First)
+                Dim oldMarker As BoxMarker = Controls.OfType(Of BoxMarker)().First
+                Controls.Remove(oldMarker)
+                oldMarker.Dispose()
             Loop
 
             ' Add start markers

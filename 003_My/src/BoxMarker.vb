@@ -228,11 +228,14 @@ Public Class BoxMarker
     End Sub
 
     Private Sub BoxMarker_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
-        _mouseImage = New Bitmap(My.Resources.FlagMouse)
+        Using flag As Bitmap = My.Resources.FlagMouse
+            _mouseImage = New Bitmap(flag)
+        End Using
         Refresh()
     End Sub
 
     Private Sub BoxMarker_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
+        _mouseImage?.Dispose()
         _mouseImage = Nothing
         Refresh()
     End Sub

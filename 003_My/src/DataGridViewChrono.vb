@@ -317,7 +317,9 @@ Public Class DataGridViewChrono
                                                    e.RowBounds.Height - 1)
         ' White is filled first so the area outside the rounded corners shows white.
         e.Graphics.FillRectangle(Brushes.White, rowRect)
-        e.Graphics.FillRoundedRectangle(New SolidBrush(Color.FromArgb(210, 230, 253)), rowRect, 2)
+        Using rowBrush As New SolidBrush(Color.FromArgb(210, 230, 253))
+            e.Graphics.FillRoundedRectangle(rowBrush, rowRect, 2)
+        End Using
     End Sub
 
 

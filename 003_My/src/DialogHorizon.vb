@@ -69,7 +69,9 @@ Public Class DialogHorizon
         End If
 
         ' TransparencyKey is the Control colour, so only this line and the darker panel show.
-        e.Graphics.DrawLine(New Pen(Color.FromArgb(255, Color.Blue), 4), p2, p1)
+        Using pen As New Pen(Color.FromArgb(255, Color.Blue), 4)
+            e.Graphics.DrawLine(pen, p2, p1)
+        End Using
     End Sub
 
     ''' <summary>

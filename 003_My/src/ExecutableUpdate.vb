@@ -108,11 +108,12 @@ Public Class ExecutableUpdate
     End Sub
     Private Sub ThreadDownloadFile_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles ThreadDownloadFile.DoWork
         e.Result = Nothing
+        Dim resp As HttpWebResponse = Nothing
         Try
             ' Download data
             Dim wr As HttpWebRequest = CType(WebRequest.Create(CStr(e.Argument)), HttpWebRequest)
             wr.UserAgent = ".NET Framework Client"
-            Dim resp As HttpWebResponse = CType(wr.GetResponse(), HttpWebResponse)
+            resp = CType(wr.GetResponse(), HttpWebResponse)
             Dim n, r As Integer
             Dim bdata(resp.ContentLength - 1) As Byte
             r = 0
@@ -136,6 +137,9 @@ Public Class ExecutableUpdate
             Thread.Sleep(2000)
         Catch ex As Exception
             Trace.WriteLine("ThreadDownloadFile Exception : " & ex.Message)
+        Finally
+            ' A failed read still releases the response and its connection.
+            If resp IsNot Nothing Then resp.Close()
         End Try
     End Sub
     Private Sub ThreadDownloadFile_ProgressChanged(ByVal sender As Object, ByVal e As ProgressChangedEventArgs) Handles ThreadDownloadFile.ProgressChanged

@@ -191,8 +191,10 @@ Public Class Gauge
         ' The rounded copy is rebuilt at the new size; the corner radius scales too, e.g. 20 × 1.5
         ' × 0.83 = 25 px.
         If Not _bitmapBackground Is Nothing Then
-            Dim bitmapResized As Bitmap = _bitmapBackground.Resize(Width, Height)
-            _bitmapRoundedBackground = bitmapResized.MakeRoundedImage(CORNER_SIZE * _controlScale * DisplayScale)
+            Using bitmapResized As Bitmap = _bitmapBackground.Resize(Width, Height)
+                _bitmapRoundedBackground?.Dispose()
+                _bitmapRoundedBackground = bitmapResized.MakeRoundedImage(CORNER_SIZE * _controlScale * DisplayScale)
+            End Using
         End If
 
     End Sub

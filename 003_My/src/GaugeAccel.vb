@@ -126,7 +126,9 @@ Public Class GaugeAccel : Inherits Gauge
         Dim downTextLocation As New PointF(Width * ACCEL_DOWN_TEXT_X_COEF, Height * ACCEL_DOWN_TEXT_Y_COEF)
         ' The en-US culture forces a decimal point, and "g" is a literal suffix, e.g. 0.46 shows
         ' "0.5g".
-        g.DrawOutlinedString(accelDownMax.ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), New Font("Microsoft Sans Serif", downTextHeight, FontStyle.Regular), brushRed, brushOutline, downTextLocation, stringFormat)
+        Using font As New Font("Microsoft Sans Serif", downTextHeight, FontStyle.Regular)
+            g.DrawOutlinedString(accelDownMax.ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), font, brushRed, brushOutline, downTextLocation, stringFormat)
+        End Using
 
         ' accelerateur
         Dim accelUpMax As Double = _accelUpMax
@@ -134,7 +136,9 @@ Public Class GaugeAccel : Inherits Gauge
         stringFormat.Alignment = StringAlignment.Near
         Dim upTextHeight As Single = Height * ACCEL_UP_TEXT_HEIGHT_COEF
         Dim upTextLocation As New PointF(Width * ACCEL_UP_TEXT_X_COEF, Height * ACCEL_UP_TEXT_Y_COEF)
-        g.DrawOutlinedString(accelUpMax.ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), New Font("Microsoft Sans Serif", upTextHeight, FontStyle.Regular), brushDarkGreen, brushOutline, upTextLocation, stringFormat)
+        Using font As New Font("Microsoft Sans Serif", upTextHeight, FontStyle.Regular)
+            g.DrawOutlinedString(accelUpMax.ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), font, brushDarkGreen, brushOutline, upTextLocation, stringFormat)
+        End Using
 
         ' images de l'accélerometre
         Dim barLocation As PointF = New PointF((Width - _accelBackground.Width) * ACCEL_IMAGE_X_COEF, Height * ACCEL_IMAGE_Y_COEF)
@@ -180,7 +184,12 @@ Public Class GaugeAccel : Inherits Gauge
         stringFormat.Alignment = StringAlignment.Far
         Dim textHeight As Single = Height * ACCEL_CENTER_TEXT_HEIGHT_COEF
         Dim textLocation As New PointF(Width * ACCEL_CENTER_TEXT_X_COEF, Height * ACCEL_CENTER_TEXT_Y_COEF)
-        g.DrawOutlinedString(Math.Abs(_accel).ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), New Font("Microsoft Sans Serif", textHeight, FontStyle.Regular), brushAccel, brushOutline, textLocation, stringFormat)
+        Using font As New Font("Microsoft Sans Serif", textHeight, FontStyle.Regular)
+            g.DrawOutlinedString(Math.Abs(_accel).ToString("0.0g", Globalization.CultureInfo.GetCultureInfo("en-US")), font, brushAccel, brushOutline, textLocation, stringFormat)
+        End Using
+        stringFormat.Dispose()
+        brushOutline.Dispose()
+        brushDarkGreen.Dispose()
 
     End Sub
 
@@ -207,7 +216,11 @@ Public Class GaugeAccel : Inherits Gauge
         Dim ImageSize As New SizeF(Width * ACCEL_IMAGE_WIDTH_COEF, Height * ACCEL_IMAGE_HEIGHT_COEF)
         ' Always resized from the resource, never from the previous copy, so resampling losses
         ' don't accumulate.
-        _accelBackground = BitmapExtension.Resize(My.Resources.AccelVert, ImageSize.Width, ImageSize.Height)
+        Dim previousBackground As Image = _accelBackground
+        Using accelVert As Bitmap = My.Resources.AccelVert
+            _accelBackground = BitmapExtension.Resize(accelVert, ImageSize.Width, ImageSize.Height)
+        End Using
+        previousBackground.Dispose()
 
     End Sub
 

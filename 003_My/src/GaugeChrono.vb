@@ -66,6 +66,8 @@ Public Class GaugeChrono
 
         ' Width of lap time
         Dim sizeTime As SizeF = measureGraphics.MeasureString("00:00.00", measureFont)
+        measureGraphics.Dispose()
+        measureFont.Dispose()
 
         ' Gauge size
         Dim gaugeWidth As Integer = CInt(50.32F + textWidth + sizeLapNumber.Width + sizeTime.Width)

@@ -87,6 +87,7 @@ Public Class GeoTrace
 
             ptPrev = ptCurr
         Next
+        pen.Dispose()
 
         ' chrono stop
         Trace.WriteLine("GeoTrace - OnPaint elapsed : " + sw.ElapsedMilliseconds.ToString + "ms")

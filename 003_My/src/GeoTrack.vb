@@ -77,6 +77,7 @@ Public Class GeoTrack
         Next
 
         g.DrawLines(trackPen, points.ToArray())
+        trackPen.Dispose()
 
         Trace.WriteLine("GeoTrack - OnPaint elapsed : " & watch.ElapsedMilliseconds.ToString() & "ms")
     End Sub

@@ -159,12 +159,14 @@ Public Class Gps
             Dim reader As New FileStream(fileName, FileMode.Open, FileAccess.Read)
             Dim f As New BinaryFormatter
             f.Binder = New GeoCoordinateBinder
-            Dim o = f.Deserialize(reader)
             Dim t As New GeoCoordinate
+            Try
+                Dim o = f.Deserialize(reader)
 
-            t = DirectCast(o, GeoCoordinate)
-
-            reader.Close()
+                t = DirectCast(o, GeoCoordinate)
+            Finally
+                reader.Close()
+            End Try
 
             Return t
         End Function

@@ -38,11 +38,11 @@ Public Class LocalFirmwareUpdateFile
         If Me.BinData Is Nothing Then Return result
         SyncLock SyncObj
             Try
-                Dim bw As New BinaryWriter(New FileStream(path, FileMode.Create, FileAccess.Write))
-                bw.Write(BinName)
-                bw.Write(BinVersion)
-                bw.Write(BinData)
-                bw.Close()
+                Using bw As New BinaryWriter(New FileStream(path, FileMode.Create, FileAccess.Write))
+                    bw.Write(BinName)
+                    bw.Write(BinVersion)
+                    bw.Write(BinData)
+                End Using
                 result = True
             Catch ex As Exception
                 Trace.WriteLine("Erreur création fichier " & path)

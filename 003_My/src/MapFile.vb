@@ -92,7 +92,7 @@ Partial Public Class MapFile
     ''' <summary>Renvoi le centre du fichier maps passé en argument.</summary>
     Public Shared Function GetMapFileAverageCoordinates(path As String) As GeoCoordinate
         ' Invalid File check
-        If path.Contains(New String(IO.Path.GetInvalidPathChars)) Then
+        If path.IndexOfAny(IO.Path.GetInvalidPathChars) >= 0 Then
             Return GeoCoordinate.Empty
         End If
 
@@ -316,7 +316,7 @@ Partial Public Class MapFile
     ''' <summary>Enregistrement le fichier Maps.</summary>
     Public Sub Save()
         ' Invalid File check
-        If Path.Contains(New String(IO.Path.GetInvalidPathChars)) Then
+        If Path.IndexOfAny(IO.Path.GetInvalidPathChars) >= 0 Then
             ' Returns without writing and without raising an error.
             Return
         End If

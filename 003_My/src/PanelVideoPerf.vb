@@ -835,7 +835,8 @@ Public Class PanelVideoPerf
             While SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Timestamp < timestamp
                 If lastFoundSampleIndex >= SelectedMotionFile.DataAcqList.Count - 1 Then Exit While
                 lastFoundSampleIndex += 1
-                direction = 2
+                ' A reinitialise request from a backward seek is kept for this tick.
+                If direction <> 1 Then direction = 2
             End While
 
             ' Valeurs pour les jauges

@@ -459,6 +459,7 @@ Partial Public Class RmzFile
                         motionFileWriter.BaseStream.Position = PosActuelle
                         motionFileWriter.Write(newShortPath)
                         motionFileWriter.Write(TailleRestante)
+                        motionFileStream.SetLength(motionFileStream.Position)
                     End If
                 End If
             Catch ex As Exception

@@ -14,7 +14,7 @@ Public Class ToolStripButtonGauge
     ''' <param name="value">    Gauge to add. </param>
     Public Sub AddGauge(ByVal value As Gauge)
         For i As Integer = 0 To DropDownItems.Count - 1
-            If DropDownItems.Item(i).Tag Is value.GetType() Then Exit Sub 'Not add an existing gauge
+            If DropDownItems.Item(i).Tag Is value Then Exit Sub 'Not add an existing gauge
         Next i
         'New Gauge
         Dim item As New ToolStripMenuItem()

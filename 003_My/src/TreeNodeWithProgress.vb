@@ -52,10 +52,12 @@ Public Class TreeNodeWithProgress
             Dim bgUpperRectf As New RectangleF(pbBounds.Left, pbBounds.Top, pbBounds.Width, pbBounds.Height * 0.35F)
             Dim bgUpperFill As New LinearGradientBrush(bgUpperRectf, Color.White, Color.FromArgb(100, Color.LightGray), LinearGradientMode.Vertical)
             gr.FillRoundedRectangle(bgUpperFill, bgUpperRectf, PROGRESS_BAR_ROUND_RADIUS, RectangleEdgeFilter.TopLeft Or RectangleEdgeFilter.TopRight)
+            bgUpperFill.Dispose()
 
             Dim bgLowerRectf As New RectangleF(pbBounds.Left, pbBounds.Top + (pbBounds.Height * 0.35F), pbBounds.Width, pbBounds.Height * 0.65F)
             Dim bgLowerFill As New LinearGradientBrush(bgLowerRectf, Color.Silver, Color.FromArgb(200, Color.LightGray), LinearGradientMode.Vertical)
             gr.FillRoundedRectangle(bgLowerFill, bgLowerRectf, PROGRESS_BAR_ROUND_RADIUS, RectangleEdgeFilter.BottomLeft Or RectangleEdgeFilter.BottomRight)
+            bgLowerFill.Dispose()
 
         End If
 
@@ -65,22 +67,26 @@ Public Class TreeNodeWithProgress
             Dim progressUpperRectf As New RectangleF(progress.Left, progress.Top, progress.Width, progress.Height * 0.35F)
             Dim progressUpperFill As New LinearGradientBrush(progressUpperRectf, Color.FromArgb(80, Color.Lime), Color.FromArgb(180, Color.Lime), LinearGradientMode.Vertical)
             gr.FillRoundedRectangle(progressUpperFill, progressUpperRectf, PROGRESS_BAR_ROUND_RADIUS, RectangleEdgeFilter.TopLeft Or RectangleEdgeFilter.TopRight)
+            progressUpperFill.Dispose()
 
             Dim progressLowerRectf As New RectangleF(progress.Left, progress.Top + (progress.Height * 0.35F), progress.Width, progress.Height * 0.65F)
             Dim progressLowerFill As New LinearGradientBrush(progressLowerRectf, Color.FromArgb(255, Color.LimeGreen), Color.FromArgb(200, Color.LimeGreen), LinearGradientMode.Vertical)
             gr.FillRoundedRectangle(progressLowerFill, progressLowerRectf, PROGRESS_BAR_ROUND_RADIUS, RectangleEdgeFilter.BottomLeft Or RectangleEdgeFilter.BottomRight)
+            progressLowerFill.Dispose()
 
         End If
 
         ' Draw border
         If pbBounds.Width > 0 Then
 
-            gr.DrawRoundedRectangle(New Pen(Color.DarkGray, PROGRESS_BAR_BORDER_WIDTH), pbBounds, PROGRESS_BAR_ROUND_RADIUS)
+            Using borderPen As New Pen(Color.DarkGray, PROGRESS_BAR_BORDER_WIDTH)
+                gr.DrawRoundedRectangle(borderPen, pbBounds, PROGRESS_BAR_ROUND_RADIUS)
+            End Using
 
             ' Draw Text
             Dim textSize As SizeF = gr.MeasureString(ProgressBar.Text, ProgressBar.Font)
             ' The text is centered on the whole bar, not just the filled part.
-            gr.DrawString(ProgressBar.Text, ProgressBar.Font, New SolidBrush(Color.Black), New PointF(pbBounds.Left + (pbBounds.Width - textSize.Width) / 2, pbBounds.Top + (pbBounds.Height - textSize.Height) / 2))
+            gr.DrawString(ProgressBar.Text, ProgressBar.Font, Brushes.Black, New PointF(pbBounds.Left + (pbBounds.Width - textSize.Width) / 2, pbBounds.Top + (pbBounds.Height - textSize.Height) / 2))
 
         End If
 
@@ -123,6 +129,8 @@ Public Class TreeNodeWithProgress
             End Get
             Set(ByVal value As Integer)
                 If Not Me._Width = value Then
+                    ' The old area is repainted too, so a narrower bar leaves no stale pixels.
+                    UpdateProgress()
                     Me._Width = value
                     UpdateProgress()
                 End If
