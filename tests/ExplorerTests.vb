@@ -113,6 +113,43 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub MovingAMapWhileTheDeviceFolderIsMissingKeepsTheProgramRunning()
+        Dim name As String = Guid.NewGuid().ToString("N")
+        NewMap(StartTests.GlobalPath("MAP_PATH"), name)
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(StartTests.GlobalPath("MAP_PATH"), name & "-folder")).FullName
+        Dim form As Form1 = StartTests.StartForm()
+        Dim tree As TreeViewExplorerMapFile = StartTests.Member(StartTests.Member(form, "PanelTrackManager1"), "TreeViewExplorerMapFile1")
+        Dim devices As String = StartTests.GlobalPath("REMOTE_DEVICE_PATH")
+        Directory.Move(devices, _dir & "-devices")
+        tree.Nodes(0).Expand()
+        Application.DoEvents()
+        Dim target As TreeNode = tree.Nodes(0).Nodes(name & "-folder")
+        Dim at As Point = tree.PointToScreen(New Point(target.Bounds.X + 2, target.Bounds.Y + 2))
+        tree.Me_DragDrop(tree, New DragEventArgs(New DataObject(tree.Nodes(0).Nodes(name & ".map")), 0, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move))
+        ' The relink thread finds no device folder; the program goes on
+        Threading.Thread.Sleep(1000)
+        Directory.Move(_dir & "-devices", devices)
+        Assert.True(File.Exists(Path.Combine(folder, name & ".map")))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub MapButtonFollowsShowFileExtension_AndAFailedUpdateKeepsItsNoneItemAndLayout()
+        NewMap(_dir, "a")
+        Dim button As New ToolStripButtonExplorerMap With {.RootDirectory = _dir}
+        Dim items As ToolStripItemCollection = button.DropDown.Items
+        Assert.Equal({ResourceManager.GetText("map", "map_none"), "", "a"}, items.Cast(Of ToolStripItem).Select(Function(i) i.Text))
+        button.ShowFileExtension = True
+        Assert.Equal("a.map", items(2).Text)
+        ' An empty filter can't be searched: the update stops but the menu keeps its "None" item
+        button.FileFilter = ""
+        Assert.Equal(ResourceManager.GetText("map", "map_none"), items(0).Text)
+        NewMap(_dir, "b")
+        button.FileFilter = "*.map"
+        Assert.True(items(3).Bounds.Top > items(2).Bounds.Top, "b laid out below a")
+    End Sub
+
+    <Fact>
     Public Sub FileSystemMonitorReportsOutsideChanges()
         Dim seen As New Concurrent.ConcurrentQueue(Of String)
         Dim monitor As New FileSystemMonitor With {.Path = _dir}

@@ -25,7 +25,7 @@ Public Class BoxMapTrackManager
             Return Me.BoxTrackTrace1.Trace.MotionMeasurementList
         End Get
         Set(ByVal value As Generic.List(Of DataAcq))
-            Me.BoxTrackTrace1.Trace.MotionMeasurementList = New Generic.List(Of DataAcq)
+            Me.BoxTrackTrace1.Trace.MotionMeasurementList = value
         End Set
     End Property
 

@@ -43,6 +43,7 @@ Public Class DialogMarkerGpsCoordinate
             Catch ex As Exception
             End Try
         End If
+        dialog.Dispose()
 
         Return Result
     End Function
@@ -113,8 +114,8 @@ Public Class DialogMarkerGpsCoordinate
         TextBox.Text = Text
         TextBox.SelectionStart = Math.Max(0, Position)
 
-        ' OK stays disabled while either box is empty.
-        If String.IsNullOrEmpty(TextBoxLatitude.Text) Or String.IsNullOrEmpty(TextBoxLongitude.Text) Then
+        ' OK stays disabled while either box is empty or holds no number yet, such as a lone "-".
+        If Not Double.TryParse(TextBoxLatitude.Text, Nothing) Or Not Double.TryParse(TextBoxLongitude.Text, Nothing) Then
             ButtonOk.Enabled = False
         Else
             ButtonOk.Enabled = True

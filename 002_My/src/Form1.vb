@@ -155,7 +155,10 @@ Public Class Form1
     Private Sub ApplicationUpdate_FileInfosCompleted(sender As Object, name As String, version As String) Handles ApplicationUpdate.FileInfosCompleted
 
         ' Si la version courante est plus ancienne que celle du repository
-        If String.Compare(Application.ProductVersion, version) < 0 Or _privateProfile.GetBoolean("DEBUG", "ApplicationUpdate", False) Then
+        ' Compared as versions, so 1.10 is newer than 1.9. A version that can't be read, as when
+        ' the service doesn't answer, offers nothing.
+        Dim newest As System.Version = Nothing
+        If (System.Version.TryParse(version, newest) AndAlso New System.Version(Application.ProductVersion) < newest) Or _privateProfile.GetBoolean("DEBUG", "ApplicationUpdate", False) Then
 
             ' Demande à l'utilisateur s'il souhaite effectuer la mise à jour de l'application
             If MessageBox.Show(Me, ResourceManager.GetText("executable_update", "application_update_available_question"), ResourceManager.GetText("executable_update", "application_update"), MessageBoxButtons.YesNo, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.Yes Then
@@ -220,7 +223,15 @@ Public Class Form1
     Private Sub UpdateMotionFileSelectedMap(oldPath As String, newPath As String)
 
         ' Recordings in every subfolder of the device folder are checked, not just the top level.
-        Dim motionFiles() As String = System.IO.Directory.GetFiles(Global.REMOTE_DEVICE_PATH, "*.ra1", System.IO.SearchOption.AllDirectories)
+        ' This runs on a thread of its own, so a device folder that is missing or can't be read is
+        ' only logged: an exception here would end the program.
+        Dim motionFiles() As String
+        Try
+            motionFiles = System.IO.Directory.GetFiles(Global.REMOTE_DEVICE_PATH, "*.ra1", System.IO.SearchOption.AllDirectories)
+        Catch ex As Exception
+            Log.WriteLine("Failed to read '" & REMOTE_DEVICE_PATH & "' folder")
+            Return
+        End Try
         Dim motionFile As String, selectedMap As String
 
         For Each motionFile In motionFiles

@@ -197,7 +197,7 @@ Partial Public Class PanelTrackManager
 
         If SelectedMapFile.Path.PathEquals(path) Then
             Dim map1 As New MapFile(path)
-            SelectedMapFile.Equals(map1)
+            If Not SelectedMapFile.Equals(map1) Then SelectedMapFile = map1
         End If
     End Sub
 

@@ -58,7 +58,9 @@ Public Class ProgressBarText
                 Dim percent As Single = ((Me.Value - Me.Minimum) / (Me.Maximum - Me.Minimum)) * 100
                 Dim percentText As String = percent.ToString("N" & DecimalPlaces.ToString()) & "%"
 
-                g.DrawString(percentText, MyBase.Font, New SolidBrush(Me.ForeColor), New PointF(Me.Width / 2.0F - g.MeasureString(percentText, Me.Font).Width / 2.0F, Me.Height / 2.0F - g.MeasureString(percentText, Me.Font).Height / 2.0F))
+                Using brush As New SolidBrush(Me.ForeColor)
+                    g.DrawString(percentText, MyBase.Font, brush, New PointF(Me.Width / 2.0F - g.MeasureString(percentText, Me.Font).Width / 2.0F, Me.Height / 2.0F - g.MeasureString(percentText, Me.Font).Height / 2.0F))
+                End Using
 
             End Using
 

@@ -217,11 +217,15 @@ Public Class ToolStripButtonExplorer
             If _ignoreEmptyDirectory Then
                 For i As Integer = directoryList.Count - 1 To 0 Step -1
                     ' A folder is kept only if some file matching FileFilter lies anywhere below
-                    ' it. Each nesting level scans its whole subtree again, so the cost grows with
-                    ' depth.
-                    If Directory.GetFiles(directoryList(i), FileFilter, SearchOption.AllDirectories).Count = 0 Then
-                        directoryList.RemoveAt(i)
-                    End If
+                    ' it, or if it can't be searched: then the rest of the menu is still built and
+                    ' its own menu shows what can be read. Each nesting level scans its whole
+                    ' subtree again, so the cost grows with depth.
+                    Try
+                        If Directory.GetFiles(directoryList(i), FileFilter, SearchOption.AllDirectories).Count = 0 Then
+                            directoryList.RemoveAt(i)
+                        End If
+                    Catch ex As Exception
+                    End Try
                 Next
             End If
             directoryList.Sort()
@@ -285,14 +289,16 @@ Public Class ToolStripButtonExplorer
                 If dropDown.Items.Find(Path.GetFileName(fileList.Item(i)), False).Count = 0 Then
                     Dim toolStripDropDownItem As New ToolStripMenuItem
                     toolStripDropDownItem.Name = Path.GetFileName(fileList.Item(i))
-                    toolStripDropDownItem.Text = If(ShowFileExtension, _
-                                                    Path.GetFileName(fileList.Item(i)), _
-                                                    Path.GetFileNameWithoutExtension(fileList.Item(i)))
                     toolStripDropDownItem.ImageScaling = ToolStripItemImageScaling.None
                     ' Files follow all folders, so the offset is directoryList.Count; e.g. with 3
                     ' folders, the second file goes to index 4.
                     dropDown.Items.Insert(i + directoryList.Count, toolStripDropDownItem)
                 End If
+                ' New and existing file items alike take their text, so ShowFileExtension reaches
+                ' menus already built.
+                dropDown.Items.Find(Path.GetFileName(fileList.Item(i)), False)(0).Text = If(ShowFileExtension, _
+                                                    Path.GetFileName(fileList.Item(i)), _
+                                                    Path.GetFileNameWithoutExtension(fileList.Item(i)))
             Next
 
             RaiseEvent AfterUpdate(Me, dropDown)
@@ -300,7 +306,11 @@ Public Class ToolStripButtonExplorer
             dropDown.ResumeLayout(False)
             dropDown.PerformLayout()
         Catch ex As Exception
-
+            ' A folder that can't be read, or an invalid filter, ends this menu's update where it
+            ' is; the menu is still closed as after a full update, so its layout resumes.
+            RaiseEvent AfterUpdate(Me, dropDown)
+            dropDown.ResumeLayout(False)
+            dropDown.PerformLayout()
         End Try
     End Sub
 

@@ -32,6 +32,8 @@ Public Class ToolStripMarkerGPS
     Public Sub New(ByVal boxMap As BoxMapTrackManager)
         Me.New()
         Me.BoxMap = boxMap
+        ' The buttons follow the markers the map already holds.
+        BoxMap_MarkerChanged(Nothing)
     End Sub
 
     ' ------------------------------------------------------------
