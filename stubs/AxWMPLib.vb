@@ -89,8 +89,8 @@ Namespace AxWMPLib
         End Property
 
         ''' <summary>
-        ''' Setting a new URL stops the current media and opens the new one (state Ready); the same URL
-        ''' again keeps the media and its position.
+        ''' Setting a URL stops the current media and opens the given one from its start (state Ready),
+        ''' the same URL again too, as the player does.
         ''' </summary>
         Public Property URL As String
             Get
@@ -98,7 +98,7 @@ Namespace AxWMPLib
             End Get
             Set(ByVal value As String)
                 If value Is Nothing Then value = String.Empty
-                If value = _url Then Return
+                If value = String.Empty AndAlso _url = String.Empty Then Return
 
                 [stop]()
                 _url = value

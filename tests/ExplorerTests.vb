@@ -60,6 +60,39 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub F2RenameConfirmingTheShownNameOfADottedFileKeepsIt()
+        Dim dotted As String = Path.Combine(_dir, "run.v2.map")
+        File.WriteAllText(dotted, "")
+        Dim tree As TreeViewExplorerMapFile = NewTree()
+        tree.SelectedFile = dotted
+        ' "run.v2" is confirmed as shown, then the message that a file can't take its own name
+        Dim answer As New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler answer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList().ForEach(Sub(f) f.DialogResult = DialogResult.OK)
+        Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.F2))
+        answer.Dispose()
+        Assert.Equal(dotted, String.Join(",", Directory.GetFiles(_dir)))
+    End Sub
+
+    <Fact>
+    Public Sub SelectedFileIsFoundBelowARootEndingWithASeparatorAndIsEmptyOnceItsFileIsGone()
+        Dim map As String = NewMap(_dir, "a")
+        Dim tree As New TreeViewExplorerMapFile With {.FileFilter = "*.map", .RootDirectory = _dir & Path.DirectorySeparatorChar}
+        tree.SelectedFile = map
+        Assert.Equal(map, tree.SelectedFile)
+        File.Delete(map)
+        Raise(tree, "OnKeyDown", New KeyEventArgs(Keys.F5))
+        Assert.Equal("", tree.SelectedFile)
+    End Sub
+
+    <Fact>
+    Public Sub ProgressNodeTextClearedCanBeSetAgain()
+        Dim bar As Object = GetType(TreeNodeWithProgress).GetField("ProgressBar", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(New TreeNodeWithProgress("run"))
+        bar.Text = Nothing
+        bar.Text = "50 %"
+        Assert.Equal("50 %", bar.Text)
+    End Sub
+
+    <Fact>
     Public Sub DeleteKeySendsTheMapToTheTrashAndTheTrackManagerDropsIt()
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", _dir) ' where the trash is under Mono
         Dim mapPath As String = NewMap(StartTests.GlobalPath("MAP_PATH"), Guid.NewGuid().ToString("N"))

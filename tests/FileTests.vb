@@ -91,7 +91,8 @@ Public Class FileTests
     <Fact>
     Public Sub KmlGivesItsTraceAndMarkers()
         Dim p As String = Path.Combine(_dir, "track.kml")
-        File.WriteAllLines(p, {"<kml><Document>", "<Placemark>", "<name>Virage</name>", "<Point>", " <coordinates>4.5,43.25,0</coordinates>", "</Point>", "</Placemark>",
+        File.WriteAllLines(p, {"<kml><Document>", "<Placemark>", "<name>Zone</name>", "<Polygon><outerBoundaryIs><LinearRing>", "<coordinates>", "4.5,43.25,0 4.6,43.3,0 4.5,43.25,0", "</coordinates>", "</LinearRing></outerBoundaryIs></Polygon>", "</Placemark>",
+                               "<Placemark>", "<name>Virage</name>", "<Point>", " <coordinates>4.5,43.25,0</coordinates>", "</Point>", "</Placemark>",
                                "<Placemark>", "<name>Trace</name>", "<LineString>", "<coordinates>", "4.5,43.25,0 4.75,43.5,0", "4.25,43.75,0", "</coordinates>", "</LineString>", "</Placemark>", "</Document></kml>"})
         Dim kml As New KmlFile(p)
         Assert.Equal({New GeoCoordinate(4.5, 43.25), New GeoCoordinate(4.75, 43.5), New GeoCoordinate(4.25, 43.75)}, kml.TraceList.Single().CoordinateList)
@@ -104,10 +105,13 @@ Public Class FileTests
     Public Sub NmeaGivesItsCoordinates()
         Dim p As String = Path.Combine(_dir, "run.nmea")
         File.WriteAllLines(p, {"$GPGGA,123519,4807.038,N,01131.000,E,1,08,0.9,545.4,M,46.9,M,,*47", "$GPGSV,3,1,11,03,03,111,00*74",
-                               "$GPRMC,123520,A,4807.500,N,01131.500,E,022.4,084.4,230394,003.1,W*6A"})
+                               "$GPRMC,123520,A,4807.500,N,01131.500,E,022.4,084.4,230394,003.1,W*6A",
+                               "$GPGGA,123521,3351.000,S,07040.000,W,1,08,0.9,545.4,M,46.9,M,,*47", "$GPRMC,123522,A,3351.600,S,07039.000,W,022.4,084.4,230394,003.1,W*6A"})
         Dim c As List(Of GeoCoordinate) = New NmeaFile(p).CoordinateList
-        Assert.Equal(2, c.Count)
+        Assert.Equal(4, c.Count)
         Assert.Equal({48.1173, 11.5167, 48.125, 11.525}, {c(0).Latitude, c(0).Longitude, c(1).Latitude, c(1).Longitude}.Select(Function(v) Math.Round(v, 4)))
+        ' South and west are negative
+        Assert.Equal({-33.85, -70.6667, -33.86, -70.65}, {c(2).Latitude, c(2).Longitude, c(3).Latitude, c(3).Longitude}.Select(Function(v) Math.Round(v, 4)))
     End Sub
 
     <Fact>
@@ -185,15 +189,22 @@ Public Class FileTests
     End Sub
 
     <Fact>
-    Public Sub KalmanFilterSettlesOnAStillMeasurement()
+    Public Sub KalmanFilterSettlesOnAStillMeasurementAndFollowsAMovingOne()
         Dim filter As New KalmanFilter
         Dim values As Func(Of DotNetMatrix.Matrix, Double()) = Function(m) CType(GetType(DotNetMatrix.Matrix).GetField("_a", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(m), Double(,)).Cast(Of Double).Select(Function(v) Math.Round(v, 2)).ToArray()
         Dim z As New DotNetMatrix.Matrix(New Double(,) {{10}, {20}, {0}, {0}})
-        Assert.Equal({0.0, 0.0, 5.0, 10.0}, values(filter.Update(z)))
-        For i As Integer = 2 To 30
+        ' Only positions are measured: the first update, with no spread on them yet, keeps the start
+        Assert.Equal({0.0, 0.0, 0.0, 0.0}, values(filter.Update(z)))
+        For i As Integer = 2 To 40
             filter.Update(z)
         Next
-        Assert.Equal({9.98, 19.97, 0.02, 0.04}, values(filter.X))
+        Assert.Equal({10.0, 20.0, 0.0, 0.0}, values(filter.X))
+        ' A point moving 1 and 2 a step (5 and 10 a second) is followed without lag
+        filter = New KalmanFilter
+        For i As Integer = 1 To 60
+            filter.Update(New DotNetMatrix.Matrix(New Double(,) {{i}, {2 * i}, {0}, {0}}))
+        Next
+        Assert.Equal({60.0, 120.0, 5.0, 10.0}, values(filter.X))
     End Sub
 
     <Fact>

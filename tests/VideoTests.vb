@@ -96,6 +96,21 @@ Public Class VideoTests
     End Sub
 
     <Fact>
+    Public Sub PlayAfterPauseGoesOnWhereItPaused()
+        Dim panel As Control = OpenRecording("Resume", 0)
+        Dim player As MediaPlayer = StartTests.Member(panel, "MediaPlayer1")
+        player.MediaTime = TimeSpan.FromSeconds(5)
+        Pump(800)
+        Item(panel, "ToolStripMenuItemVideoPlay").PerformClick()
+        Assert.Equal(MediaState.Paused, player.MediaState)
+        Assert.True(player.Play())
+        Pump(300)
+        Assert.Equal(MediaState.Playing, player.MediaState)
+        Assert.InRange(player.MediaTime.TotalSeconds, 5.0, 7.0)
+        panel.FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub GaugesShowTheRecordingAtTheVideoTimeMinusTheOffset()
         Dim panel As Control = OpenRecording("Sync", 2.0)
         Dim player As MediaPlayer = StartTests.Member(panel, "MediaPlayer1")

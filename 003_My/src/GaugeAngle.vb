@@ -201,6 +201,18 @@ Public Class GaugeAngle
         ' Paint on top
         curvePen.Width = curveBorderWidth
         g.DrawLine(curvePen, p1, p2)
+
+        ' Release what this paint made
+        fmtCenter.Dispose()
+        outlineBrush.Dispose()
+        leftColor.Dispose()
+        rightColor.Dispose()
+        centerColor.Dispose()
+        fontLeft.Dispose()
+        fontRight.Dispose()
+        fontCenter.Dispose()
+        curvePen.Dispose()
+        pen2.Dispose()
     End Sub
 
     '

@@ -222,6 +222,11 @@ Public Class GaugeChrono
         Dim locText4 As PointF = New PointF(maxWidth + (Me.Height * 0.88), Me.Height * 0.7)
         e.Graphics.DrawOutlinedString(_bestLapTime, fontUnit, Brushes.Red, outlineBrush, locText4, fmtLeft)
 
+        ' Release what this paint made
+        fmtLeft.Dispose()
+        outlineBrush.Dispose()
+        fontUnit.Dispose()
+
         MyBase.OnPaint(e)
     End Sub
 

@@ -37,8 +37,8 @@ Public Class KalmanFilter
                         {0, 0, 0, 0.1}})
 
         H = New Matrix(New Double(,) _
-                       {{1, 0, 1, 0}, _
-                        {0, 1, 0, 1}, _
+                       {{1, 0, 0, 0}, _
+                        {0, 1, 0, 0}, _
                         {0, 0, 0, 0}, _
                         {0, 0, 0, 0}})
         ' The nonzero R keeps the matrix passed to Inverse invertible, even while P starts at

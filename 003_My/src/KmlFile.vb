@@ -60,6 +60,8 @@ Public Class KmlFile
                     'Le endroit a un nom, on peut lire la coordonnée
                     Do While StreamFile.EndOfStream = False
                         CurrentLine = StreamFile.ReadLine.Trim
+                        ' A placemark with neither a point nor a line, such as a polygon, ends here.
+                        If CurrentLine.Equals(PLACEMARK_END) Then Exit Do
 
                         If CurrentLine.Equals(POINT_START) Then 'Cette objet est un marqueur
                             Dim Marker As New KmlMarker

@@ -479,7 +479,6 @@ Public Class MediaPlayer
         ' Only a paused file is resumed in place. Any other state reloads the file and rechecks
         ' its streams through Play(fileName).
         If _mediaState = MediaState.Paused Then
-            AxWindowsMediaPlayer1.URL = FileName
             AxWindowsMediaPlayer1.Ctlcontrols.play()
 
             Return True

@@ -71,11 +71,16 @@ Public Class NmeaFile
                     ' Longitude has three degree digits: "01131.000" gives 11 + 31 / 60 = 11.5167.
                     coordinate.Longitude = Convert.ToSingle(strCta(4).Substring(0, 3))
                     coordinate.Longitude += Convert.ToSingle(strCta(4).Substring(3), CultureInfo.InvariantCulture) / 60.0F
+                    ' South and west follow each value and make it negative.
+                    If strCta(3).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
+                    If strCta(5).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
                 ElseIf strCta(0).Equals(MESSAGE_RMC) Then
                     coordinate.Latitude = Convert.ToSingle(strCta(3).Substring(0, 2))
                     coordinate.Latitude += Convert.ToSingle(strCta(3).Substring(2), CultureInfo.InvariantCulture) / 60.0F ' Conversion en degrés
                     coordinate.Longitude = Convert.ToSingle(strCta(5).Substring(0, 3))
                     coordinate.Longitude += Convert.ToSingle(strCta(5).Substring(3), CultureInfo.InvariantCulture) / 60.0F
+                    If strCta(4).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
+                    If strCta(6).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
                 Else
                     ' Other sentence types are skipped without stopping the read.
                     Continue While

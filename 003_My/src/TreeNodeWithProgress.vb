@@ -160,7 +160,7 @@ Public Class TreeNodeWithProgress
                 Return _Text
             End Get
             Set(ByVal value As String)
-                If Not Me._Text.Equals(value) Then
+                If Not String.Equals(Me._Text, value) Then
                     Me._Text = value
                     UpdateProgress()
                 End If

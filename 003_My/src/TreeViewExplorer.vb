@@ -115,7 +115,8 @@ Public Class TreeViewExplorer
     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectedFile As String
         Get
-            ' Returns an empty string when no file is selected.
+            ' Returns an empty string when no file is selected, or when a refresh removed its node.
+            If _selectedFileNode IsNot Nothing AndAlso _selectedFileNode.TreeView Is Nothing Then Return String.Empty
             Return GetFullPath(_selectedFileNode)
         End Get
         Set(value As String)
@@ -643,9 +644,10 @@ Public Class TreeViewExplorer
 
                 fileName = targetFile
                 If (DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "rename_file"), fileName) <> Windows.Forms.DialogResult.OK) Then Return
-                ' The original extension is always kept, and ChangeExtension replaces any dot
-                ' suffix that was typed: "v1.2" on "a.txt" becomes "v1.txt".
-                targetPath = Path.Combine(Path.GetDirectoryName(sourcePath), Path.ChangeExtension(fileName, Path.GetExtension(sourcePath)))
+                ' The original extension is always kept. The shown name left as it is keeps the
+                ' whole name ("a.b" of "a.b.txt"), and ChangeExtension replaces any dot suffix
+                ' that was typed: "v1.2" on "a.txt" becomes "v1.txt".
+                targetPath = Path.Combine(Path.GetDirectoryName(sourcePath), If(fileName.Equals(targetFile), Path.GetFileName(sourcePath), Path.ChangeExtension(fileName, Path.GetExtension(sourcePath))))
                 ' Only sibling nodes are checked. A clash with a file hidden by FileFilter shows
                 ' up as the rename error instead.
                 targetNode = FindNode(_handledNode.Parent.Nodes, targetPath, True)
@@ -1025,10 +1027,10 @@ Public Class TreeViewExplorer
                 resultNode = node
                 Exit For
             ElseIf (node.Nodes.Count > 0 And searchAllChildren) Then
-                Dim nodeSubPath As String = nodePath & System.IO.Path.DirectorySeparatorChar
+                Dim nodeSubPath As String = nodePath.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
                 ' The separator is appended before the prefix test so that "C:\Data2\x" does not
-                ' descend into "C:\Data". The search follows only the first node whose path is a
-                ' prefix.
+                ' descend into "C:\Data"; a root that ends with one, such as "C:\", keeps just one.
+                ' The search follows only the first node whose path is a prefix.
                 If (StringExtension.PathEquals(path.Substring(0, Math.Min(path.Length, nodeSubPath.Length)), nodeSubPath)) Then
                     resultNode = FindNode(node.Nodes, path, searchAllChildren)
                     Exit For

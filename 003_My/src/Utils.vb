@@ -160,8 +160,9 @@ Public Class Utils
     End Sub
 
     Public Shared Sub DoMouseClick(ByVal x As UInt32, ByVal y As UInt32)
-        ' Flags 6 are left-down (2) plus left-up (4), a full left click.
-        mouse_event(6, x, y, 0, 0)
+        ' Flags &H8007 are move (1) to an absolute place (&H8000), given from 0 to 65535 across the
+        ' primary screen, then left-down (2) plus left-up (4), a full left click there.
+        mouse_event(&H8007, x * 65535 \ (Screen.PrimaryScreen.Bounds.Width - 1), y * 65535 \ (Screen.PrimaryScreen.Bounds.Height - 1), 0, 0)
     End Sub
 
 End Class
