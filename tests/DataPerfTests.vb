@@ -104,6 +104,25 @@ Public Class DataPerfTests
     End Sub
 
     <Fact>
+    Public Sub TimesFromTheStartPastAnHourSortAfterShorterOnes()
+        ' Laps of 25 min: 25:00.00, 50:00.00, 1:15:00.00 and 1:40:00.00 from the start
+        Dim results As New ChronoResults
+        For i As Integer = 0 To 3
+            results.LapResults.Add(New ChronoLapResults(1, CUInt(i * 1500000)) With {.EndTimestamp = CUInt((i + 1) * 1500000)})
+            results.LapResults(i).PartialTime(0) = 1500000UI
+        Next
+        Dim grid As New DataGridViewChrono With {.Results = results}
+        ' Rows compared as Windows' grid does it when sorting, through SortCompare (Mono's compares the texts itself)
+        Dim compare As Func(Of Integer, Integer, Integer) = Function(x, y)
+                                                                Dim e As New DataGridViewSortCompareEventArgs(grid.Columns(3), grid.Rows(x).Cells(3).Value, grid.Rows(y).Cells(3).Value, x, y)
+                                                                GetType(DataGridView).GetMethod("OnSortCompare", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, {e})
+                                                                Return e.SortResult
+                                                            End Function
+        Assert.Equal({"50:00.00", "1:15:00.00"}, {grid.Rows(1).Cells(3).Value, grid.Rows(2).Cells(3).Value})
+        Assert.Equal({-1, 1, -1, 1}, {compare(1, 2), compare(2, 1), compare(0, 3), compare(3, 0)})
+    End Sub
+
+    <Fact>
     Public Sub PickedLapDrawsItsTraceAndThePointerOnItShowsItsValues()
         MakeMap("Circuit", 0)
         Dim form As Form1 = StartTests.StartForm()

@@ -60,6 +60,16 @@ Public Class ExplorerTests
     End Sub
 
     <Fact>
+    Public Sub MapButtonAnnouncesADifferentMapSetInItOnce()
+        Dim a As New MapFile(NewMap(_dir, "a")), b As New MapFile(NewMap(_dir, "b"))
+        Dim button As New ToolStripButtonExplorerMap With {.RootDirectory = _dir, .SelectedFile = a}, seen As New List(Of MapFile)
+        AddHandler button.SelectedMapChanged, Sub(s, value) seen.Add(value)
+        button.SelectedFile = b
+        button.SelectedFile = b
+        Assert.Same(b, seen.Single())
+    End Sub
+
+    <Fact>
     Public Sub DeleteKeySendsTheMapToTheTrashAndTheTrackManagerDropsIt()
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", _dir) ' where the trash is under Mono
         Dim mapPath As String = NewMap(StartTests.GlobalPath("MAP_PATH"), Guid.NewGuid().ToString("N"))

@@ -69,6 +69,15 @@ Public Class FileTests
         rmz.SetFlagNewValue(True)
         Assert.True(RmzFile.GetFlagNewValue(rmz.Path))
         Assert.True(rmz.Equals(New RmzFile(rmz.Path)))
+        ' A timestamp a little below the one before takes the smallest step after it
+        Dim jitter As String = Write("jitter.rmz", Sub(w)
+                                                      w.Write("RMZ") : w.Write("1.2") : w.Write(3)
+                                                      For Each t As UInteger In {1000UI, 1100UI, 1095UI}
+                                                          w.Write(t) : w.Write(2.0) : w.Write(47.0) : w.Write(80.0) : w.Write(25.0) : w.Write(-30)
+                                                      Next
+                                                      w.Write(0) : w.Write("Ledenon")
+                                                  End Sub)
+        Assert.Equal({1000UI, 1100UI, 1190UI}, New Ra1File(jitter).DataAcqList.Select(Function(a) a.Timestamp))
     End Sub
 
     <Fact>
@@ -127,6 +136,13 @@ Public Class FileTests
         For Each l As ChronoLapResults In laps.GetRange(1, 3)
             Assert.InRange(l.Time, lap - 60, lap + 60)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub LatitudesTenDegreesApartBothWays()
+        Dim gps As New Gps
+        Assert.InRange(gps.LatitudeToDistance(10, 20), 1111900.0, 1112000.0)
+        Assert.InRange(gps.DistanceToLatitude(10, 1111950.0), 19.9, 20.1)
     End Sub
 
     <Fact>

@@ -7,6 +7,7 @@ Public Class UpdateTests
     Private ReadOnly _files As New Dictionary(Of String, Byte())
     Private ReadOnly _url As String
     Private ReadOnly _dir As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private ReadOnly _release As New Threading.ManualResetEventSlim
 
     Public Sub New()
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -31,9 +32,15 @@ Public Class UpdateTests
                 Dim c As Net.HttpListenerContext = _listener.GetContext()
                 Dim name As String = c.Request.Url.AbsolutePath.TrimStart("/"c), data As Byte() = Nothing
                 If _files.TryGetValue(name, data) Then
-                    c.Response.AddHeader("Content-Disposition", "attachment; filename=" & name)
-                    c.Response.ContentLength64 = data.Length
-                    c.Response.OutputStream.Write(data, 0, data.Length)
+                    ' A "plain" file comes without Content-Disposition, a "chunked" one without a length;
+                    ' a "cut" one ends half way, a "slow" one waits there for _release
+                    If Not name.StartsWith("plain") Then c.Response.AddHeader("Content-Disposition", "attachment; filename=" & name)
+                    If name.StartsWith("chunked") Then c.Response.SendChunked = True Else c.Response.ContentLength64 = data.Length
+                    Dim half As Integer = If(name.StartsWith("cut") Or name.StartsWith("slow"), data.Length \ 2, data.Length)
+                    c.Response.OutputStream.Write(data, 0, half)
+                    If name.StartsWith("cut") Then c.Response.Abort() : Continue While
+                    If name.StartsWith("slow") Then c.Response.OutputStream.Flush() : _release.Wait()
+                    c.Response.OutputStream.Write(data, half, data.Length - half)
                 Else
                     c.Response.StatusCode = 404
                 End If
@@ -150,6 +157,81 @@ Public Class UpdateTests
         Assert.Equal({"True False", "True True"}, seen.ToArray())
         Assert.Equal(100, progress)
         Assert.Equal(_files("a"), File.ReadAllBytes(a))
+        Assert.Equal(_files("b"), File.ReadAllBytes(b))
+    End Sub
+
+    <Fact>
+    Public Sub DownloadsWithoutNameOrLengthOrCutShortLetTheNextOnesThrough()
+        Dim a As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".a"), cut As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".cut")
+        _files("plain") = {1, 2}
+        _files("cut") = New Byte(4095) {}
+        Dim http As New HttpCommunication(), done As New Threading.CountdownEvent(1)
+        AddHandler http.DownloadCompleted, Sub() done.Signal()
+        Start(Sub()
+                  ' Three responses of unknown length hold no connection; a cut one is no file
+                  For i As Integer = 1 To 3
+                      _files("chunked" & i) = {3}
+                      http.Download(_url & "chunked" & i, Path.Combine(_dir, "chunked" & i))
+                  Next
+                  http.Download(_url & "cut", cut)
+                  http.Download(_url & "plain", a)
+              End Sub)
+        Assert.True(done.Wait(10000))
+        Assert.Equal(_files("plain"), File.ReadAllBytes(a))
+        Assert.False(File.Exists(cut))
+    End Sub
+
+    <Fact>
+    Public Sub AbortedDownloadKeepsTheDestinations()
+        Dim a As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".a"), b As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".b")
+        File.WriteAllText(a, "old a")
+        File.WriteAllText(b, "old b")
+        _files("slow") = New Byte(65535) {}
+        _files("b") = {2, 2}
+        Dim http As New HttpCommunication(), read As New Threading.ManualResetEventSlim, completed As Integer = 0
+        AddHandler http.DownloadProgressChanged, Sub(value) read.Set()
+        AddHandler http.DownloadCompleted, Sub() completed += 1
+        Start(Sub()
+                  http.Download(_url & "slow", a)
+                  http.Download(_url & "b", b)
+              End Sub)
+        Assert.True(read.Wait(10000))
+        http.Abort()
+        _release.Set()
+        Dim until As Date = Now.AddSeconds(10)
+        While http.IsRunning AndAlso Now < until
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.False(http.IsRunning)
+        Assert.Equal(0, completed)
+        Assert.Equal({"old a", "old b"}, {File.ReadAllText(a), File.ReadAllText(b)})
+    End Sub
+
+    ' Holds what a worker posts to the context it was started in (its completion) for the test to run
+    Private Class HeldContext
+        Inherits Threading.SynchronizationContext
+        Public ReadOnly Posted As New Collections.Concurrent.BlockingCollection(Of Action)
+        Public Overrides Sub Post(d As Threading.SendOrPostCallback, state As Object)
+            Posted.Add(Sub() d(state))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub DownloadQueuedAsTheWorkerLeavesIsDone()
+        Dim a As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".a"), b As String = Path.Combine(_dir, Path.GetFileName(_dir) & ".b")
+        _files("a") = {1}
+        _files("b") = {2, 2}
+        Dim http As New HttpCommunication(), done As New Threading.CountdownEvent(2), held As New HeldContext, completion As Action = Nothing
+        AddHandler http.DownloadCompleted, Sub() done.Signal()
+        Dim old As Threading.SynchronizationContext = Threading.SynchronizationContext.Current
+        Threading.SynchronizationContext.SetSynchronizationContext(held)
+        http.Download(_url & "a", a)
+        Threading.SynchronizationContext.SetSynchronizationContext(old)
+        ' Once the worker posts its completion it has left its loop, but is busy till that runs
+        Assert.True(held.Posted.TryTake(completion, 10000))
+        http.Download(_url & "b", b)
+        Start(completion)
+        Assert.True(done.Wait(10000))
         Assert.Equal(_files("b"), File.ReadAllBytes(b))
     End Sub
 End Class

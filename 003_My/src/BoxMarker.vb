@@ -99,6 +99,7 @@ Public Class BoxMarker
             Return _marker.Type
         End Get
         Set(ByVal value As GpsMarkerType)
+            _marker.Type = value
             ' update flag image
             If value = GpsMarkerType.TypeStart Then
                 ' Each call makes a new Bitmap copy of the resource. An unlisted type leaves no

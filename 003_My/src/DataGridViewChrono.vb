@@ -253,6 +253,14 @@ Public Class DataGridViewChrono
         End If
     End Function
 
+    Private Function TimeCell(ByVal cellvalue As Object) As Object
+
+        ' Zeros on the left give every time the same length, so "1:02:05.00" sorts after
+        ' "59:00.00". An empty cell keeps the "9999999" that sorts it last.
+        If cellvalue Is String.Empty Then Return EmptyCell(cellvalue)
+        Return CStr(cellvalue).PadLeft(13, "0"c)
+    End Function
+
     Public Function ReferenceCell(ByVal cellvalue As Object) As Object
 
         cellvalue = EmptyCell(cellvalue)
@@ -334,14 +342,14 @@ Public Class DataGridViewChrono
                     e.Handled = True
                 Case 3
                     ' Times are compared as text. Fixed two-digit fields make mm:ss.cc values sort
-                    ' in time order.
-                    e.SortResult = If(CStr(EmptyCell(e.CellValue1)) < CStr(EmptyCell(e.CellValue2)), -1, 1)
+                    ' in time order, and TimeCell pads an hour-plus time to sort after them.
+                    e.SortResult = If(CStr(TimeCell(e.CellValue1)) < CStr(TimeCell(e.CellValue2)), -1, 1)
                     e.Handled = True
                 Case 4
-                    e.SortResult = If(CStr(EmptyCell(e.CellValue1)) < CStr(EmptyCell(e.CellValue2)), -1, 1)
+                    e.SortResult = If(CStr(TimeCell(e.CellValue1)) < CStr(TimeCell(e.CellValue2)), -1, 1)
                     e.Handled = True
                 Case Else
-                    e.SortResult = If(CStr(EmptyCell(e.CellValue1)) < CStr(EmptyCell(e.CellValue2)), -1, 1)
+                    e.SortResult = If(CStr(TimeCell(e.CellValue1)) < CStr(TimeCell(e.CellValue2)), -1, 1)
                     e.Handled = True
             End Select
         Catch ex As Exception

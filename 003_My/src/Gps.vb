@@ -49,14 +49,14 @@ Public Class Gps
         Return angle * (180 / Math.PI)
     End Function
     Public Function LatitudeToDistance(ByVal Latitude1 As Double, ByVal Latitude2 As Double) As Double
-        Dim cos As Double = Math.Cos(GPS.DegreesToRadians(Latitude1) + GPS.DegreesToRadians(Latitude2))
+        Dim cos As Double = Math.Cos(GPS.DegreesToRadians(Latitude2) - GPS.DegreesToRadians(Latitude1))
         cos = Math.Max(Math.Min(cos, 1), -1)
         Dim val As Double = Math.Acos(cos)
         Return val * 6371007.2
     End Function
     Public Function DistanceToLatitude(ByVal Latitude As Double, ByVal Distance As Double) As Double
         Dim cos As Double = Math.Cos(Distance / 6378137)
-        Return RadiansToDegrees(Math.Acos(cos) - GPS.DegreesToRadians(Latitude))
+        Return RadiansToDegrees(Math.Acos(cos) + GPS.DegreesToRadians(Latitude))
     End Function
     Public Function GetLongitudeDistance(ByVal Coordinate As System.Drawing.PointF, ByVal Lng As Double) As Double
         Dim lat1 As Double = GPS.DegreesToRadians(Coordinate.X)

@@ -548,6 +548,7 @@ Public Class PanelVideoPerf
     Private Sub ToolOverlayPicture_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemRecordFrame.Click
         If _dialogOverlayPicture.Visible Then Return
         _dialogOverlayPicture = New DialogOverlayPicture
+        AddHandler _dialogOverlayPicture.VisibleChanged, AddressOf DialogOverlayPicture_VisibleChanged
         _dialogOverlayPicture.Show(Me)
     End Sub
 

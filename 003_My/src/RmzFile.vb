@@ -579,7 +579,7 @@ Partial Public Class RmzFile
             ' timestamp following a 0, pass through unchanged.
             If _previousTimestamp > 0 Then
 
-                _gap = CInt(timestamp - _previousTimestamp)
+                _gap = CInt(CLng(timestamp) - _previousTimestamp)
                 If _gap > 110 And _gap < 400 Then
                     timestamp = _previousTimestamp + 110
                 ElseIf _gap < 90 Then

@@ -20,10 +20,14 @@ Public Class ToolStripButtonExplorerMap
             Return _selectedFile
         End Get
         Set(ByVal value As MapFile)
+            Dim changed As Boolean = value IsNot Nothing AndAlso (_selectedFile Is Nothing OrElse Not _selectedFile.Path.PathEquals(value.Path))
             _selectedFile = value
             ' Item tags hold file paths, and the search descends into sub-folder menus. Nothing
             ' selects the "None" item rather than clearing the selection.
             SelectedItem = If(value IsNot Nothing, FindItem(DropDown, value.Path, True), _toolStripItemMapNone)
+            ' The item handler above already sees the new path, so a different map is announced
+            ' here, with the caller's instance.
+            If changed Then SelectedFileInternal = value
         End Set
     End Property
 
@@ -34,7 +38,8 @@ Public Class ToolStripButtonExplorerMap
         Set(ByVal value As MapFile)
             _selectedFile = value
             ' This is the only place SelectedMapChanged is raised; the public SelectedFile setter
-            ' raises it only through the SelectedItemChanged handler.
+            ' raises it through here for a different map, and through the SelectedItemChanged
+            ' handler for Nothing.
             RaiseEvent SelectedMapChanged(Me, value)
         End Set
     End Property

@@ -75,6 +75,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
             Me.DataAcqList = dataAcqList
             Me.GaugeList = GaugeList
             Me.TransparentGaugeBackground = TransparentGaugeBackground
+            FFmpeg = Nothing ' l'encodeur d'un encodage précédent ne sert plus
 
             If LogoVideo IsNot Nothing Then
 
@@ -205,7 +206,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
 
     Private Sub _encodingThread_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _encodingThread.RunWorkerCompleted
         Try
-            If FFmpeg Is Nothing Then Return
+            If FFmpeg Is Nothing Then Exit Try
 
             ' supprime le fichier si annulation - message indiquant que c'est un échec ??
             If CInt(e.Result) <> 0 Then
@@ -217,7 +218,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
 
         Dim result As EncodageResult = e.Result
 
-        RaiseEvent Completed(Me, result, If(result = EncodageResult.Failed, FFmpeg.GetErrorMessage, String.Empty))
+        RaiseEvent Completed(Me, result, If(result = EncodageResult.Failed AndAlso FFmpeg IsNot Nothing, FFmpeg.GetErrorMessage, String.Empty))
     End Sub
 
     Private Sub FFmpeg_FrameChanged(sender As ReMedia.FFmpegOverlay, FrameBitmap As System.Drawing.Bitmap, currentPosition As System.TimeSpan) Handles FFmpeg.FrameChanged
