@@ -300,18 +300,15 @@ Public Class ToolStripButtonExplorer
                                                     Path.GetFileName(fileList.Item(i)), _
                                                     Path.GetFileNameWithoutExtension(fileList.Item(i)))
             Next
-
-            RaiseEvent AfterUpdate(Me, dropDown)
-
-            dropDown.ResumeLayout(False)
-            dropDown.PerformLayout()
         Catch ex As Exception
             ' A folder that can't be read, or an invalid filter, ends this menu's update where it
-            ' is; the menu is still closed as after a full update, so its layout resumes.
-            RaiseEvent AfterUpdate(Me, dropDown)
-            dropDown.ResumeLayout(False)
-            dropDown.PerformLayout()
+            ' is; the menu is still closed below as after a full update, so its layout resumes.
         End Try
+
+        RaiseEvent AfterUpdate(Me, dropDown)
+
+        dropDown.ResumeLayout(False)
+        dropDown.PerformLayout()
     End Sub
 
     Private Sub RemoveSubItems(ByVal item As ToolStripMenuItem)

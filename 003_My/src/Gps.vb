@@ -156,17 +156,14 @@ Public Class Gps
         ''' Me is ignored, and the value read from fileName is returned.
         ''' </summary>
         Public Function deSerialize(ByVal fileName As String) As GeoCoordinate
-            Dim reader As New FileStream(fileName, FileMode.Open, FileAccess.Read)
             Dim f As New BinaryFormatter
             f.Binder = New GeoCoordinateBinder
             Dim t As New GeoCoordinate
-            Try
+            Using reader As New FileStream(fileName, FileMode.Open, FileAccess.Read)
                 Dim o = f.Deserialize(reader)
 
                 t = DirectCast(o, GeoCoordinate)
-            Finally
-                reader.Close()
-            End Try
+            End Using
 
             Return t
         End Function
