@@ -84,15 +84,23 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub ApplicationUpdateReadsTheProductInfosAndWritesTheDownload()
-        _files("new.bin") = {1, 2, 3, 250}
-        ServeInfos(Item("Other", "other.bin", "9.0"), Item("TrackDataAcq", "new.bin", "1.1.0.0"))
-        Dim update As New ApplicationUpdate(), done As New Threading.ManualResetEventSlim, dest As String = Path.Combine(_dir, "new.bin")
+        ' The download is the setup that is then started: a managed exe (Mono runs those) that ends at once
+        Dim setup As Reflection.Emit.AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New Reflection.AssemblyName("setup"), Reflection.Emit.AssemblyBuilderAccess.Save, _dir)
+        Dim setupType As Reflection.Emit.TypeBuilder = setup.DefineDynamicModule("setup", "setup.exe").DefineType("Setup")
+        Dim setupMain As Reflection.Emit.MethodBuilder = setupType.DefineMethod("Main", Reflection.MethodAttributes.Static Or Reflection.MethodAttributes.Public)
+        setupMain.GetILGenerator().Emit(Reflection.Emit.OpCodes.Ret)
+        setupType.CreateType()
+        setup.SetEntryPoint(setupMain)
+        setup.Save("setup.exe")
+        _files("new.exe") = File.ReadAllBytes(Path.Combine(_dir, "setup.exe"))
+        ServeInfos(Item("Other", "other.bin", "9.0"), Item("TrackDataAcq", "new.exe", "1.1.0.0"))
+        Dim update As New ApplicationUpdate(), done As New Threading.ManualResetEventSlim, dest As String = Path.Combine(_dir, "new.exe")
         Dim infos As UpdateFileInfos = InfosOf(update, "TrackDataAcq")
-        Assert.Equal({"new.bin", "1.1.0.0", _url & "new.bin"}, {infos.Name, infos.Version, infos.Uri})
+        Assert.Equal({"new.exe", "1.1.0.0", _url & "new.exe"}, {infos.Name, infos.Version, infos.Uri})
         AddHandler update.DownloadSucceeded, Sub(s) done.Set()
         Start(Sub() update.DownloadFile(dest))
         Assert.True(done.Wait(10000))
-        Assert.Equal(_files("new.bin"), File.ReadAllBytes(dest))
+        Assert.Equal(_files("new.exe"), File.ReadAllBytes(dest))
     End Sub
 
     <Fact>

@@ -543,9 +543,9 @@ Public Class PanelDataPerf
     Protected Sub OnSaveAs(fileName As String)
         Try
             _dialogSaveMotionFile.Title = ResourceManager.GetText("file_system", "save_as")
-            ' With no remembered save folder, the last opened file name is passed as the initial
-            ' directory.
-            _dialogSaveMotionFile.InitialDirectory = _privateProfile.GetString("DIR", "Save3DMS", _dialogOpenMotionFile.FileName)
+            ' With no remembered save folder, the folder of the last file opened by the dialog is
+            ' the initial directory (none when no file was opened by it).
+            _dialogSaveMotionFile.InitialDirectory = _privateProfile.GetString("DIR", "Save3DMS", If(_dialogOpenMotionFile.FileName = String.Empty, String.Empty, IO.Path.GetDirectoryName(_dialogOpenMotionFile.FileName)))
             _dialogSaveMotionFile.Filter = ResourceManager.GetText("file_system", "galronex_file_filter", "|*.ra1")
             _dialogSaveMotionFile.FileName = fileName
 

@@ -543,7 +543,8 @@ Partial Public Class PanelTrackManager
         Try
 
             _dialogSaveMapFile.Title = GetText("file_system", "save_as")
-            _dialogSaveMapFile.InitialDirectory = _privateProfile.GetString("DIR", "SaveMap", _dialogOpenMapFile.FileName)
+            ' With no remembered save folder, the folder of the last map opened by the dialog.
+            _dialogSaveMapFile.InitialDirectory = _privateProfile.GetString("DIR", "SaveMap", If(_dialogOpenMapFile.FileName = String.Empty, String.Empty, Path.GetDirectoryName(_dialogOpenMapFile.FileName)))
             _dialogSaveMapFile.Filter = GetText("file_system", "map_file_filter", "|*.map")
             _dialogSaveMapFile.FileName = fileName
 

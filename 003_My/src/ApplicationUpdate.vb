@@ -31,10 +31,11 @@ Public Class ApplicationUpdate
                 writer.Close()
             End Try
 
-            OnDownloadSucceeded()
-
-            ' lance le setup
+            ' lance le setup, before the success is raised, so a setup that can't start raises
+            ' only the failure
             System.Diagnostics.Process.Start(updateFileDestination)
+
+            OnDownloadSucceeded()
 
         Catch ex As Exception
             OnDownloadFailed()

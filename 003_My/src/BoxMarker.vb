@@ -321,7 +321,9 @@ Public Class BoxMarker
         End If
 
         ' draw flag number
-        e.Graphics.DrawString((_marker.Number + 1).ToString(), New Drawing.Font("Arial Narrow", 8, FontStyle.Bold), Brushes.White, 17, 12)
+        Using font As New Drawing.Font("Arial Narrow", 8, FontStyle.Bold)
+            e.Graphics.DrawString((_marker.Number + 1).ToString(), font, Brushes.White, 17, 12)
+        End Using
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)

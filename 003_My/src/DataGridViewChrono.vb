@@ -290,7 +290,9 @@ Public Class DataGridViewChrono
                                                      e.RowBounds.Top,
                                                      Me.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).Sum(Function(c) c.Width) - 1,
                                                      e.RowBounds.Height - 1)
-            e.Graphics.DrawRoundedRectangle(New Pen(Color.FromArgb(124, 162, 206)), rowRect, 2)
+            Using pen As New Pen(Color.FromArgb(124, 162, 206))
+                e.Graphics.DrawRoundedRectangle(pen, rowRect, 2)
+            End Using
             If Not Me.Results Is Nothing Then
                 If e.RowIndex < Me.Results.LapResults.Count Then
                     Try

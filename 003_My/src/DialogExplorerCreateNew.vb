@@ -30,6 +30,8 @@ Public Class DialogExplorerCreateNew
       Dim Ret As System.Windows.Forms.DialogResult = dlg.ShowDialog(Owner)
 
       Name = dlg.TextBoxFileName.Text
+      dlg.ToolTipFileCharacterNotAllowed.Dispose()
+      dlg.Dispose()
 
       Return Ret
    End Function

@@ -68,7 +68,6 @@ Public Class GaugeAccel : Inherits Gauge
         ' Add any initialization after the InitializeComponent() call.
         AddHandler SizeChanged, AddressOf GaugeAccel_SizeChanged
 
-        ' When the current value is already 0, SetAccel returns early and no repaint happens.
         Reset()
 
     End Sub
@@ -79,6 +78,9 @@ Public Class GaugeAccel : Inherits Gauge
         _accelUpMax = 0
 
         SetAccel(0)
+        ' SetAccel returns early when the current value is already 0, so the cleared peaks are
+        ' repainted here.
+        Refresh()
 
     End Sub
 

@@ -128,8 +128,10 @@ Public Class GaugeAccel2d : Inherits Gauge
                 e.Graphics.DrawLine(penGreen, lastPoint, currentPoint)
                 lastPoint = currentPoint
             Next
+            penGreen.Dispose()
 
         End If
+        brushOutline.Dispose()
 
         MyBase.OnPaint(e)
 

@@ -153,6 +153,7 @@ Public Class GaugeMap
                 g.FillEllipse(markerBrush, p.X - radius, p.Y - radius, radius * 2, radius * 2)
             End Using
         Next
+        outlineBrush.Dispose()
     End Sub
 
     '

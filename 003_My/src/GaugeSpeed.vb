@@ -132,6 +132,10 @@ Public Class GaugeSpeed
         Using needlePen As New Pen(Color.Red, needleWidth) With {.StartCap = Drawing2D.LineCap.Round, .EndCap = Drawing2D.LineCap.Round}
             g.DrawLine(needlePen, p1, p2)
         End Using
+        fmtCenter.Dispose()
+        outlineBrush.Dispose()
+        fontSpeed.Dispose()
+        fontUnit.Dispose()
     End Sub
 
     '

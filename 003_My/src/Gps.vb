@@ -146,11 +146,11 @@ Public Class Gps
         ''' </summary>
         Public Sub serialize(ByVal fileName As String)
 
-            Dim writer As New FileStream(fileName, FileMode.Create, FileAccess.ReadWrite)
+            Using writer As New FileStream(fileName, FileMode.Create, FileAccess.ReadWrite)
 
-            Dim f As New BinaryFormatter
-            f.Serialize(writer, Me)
-            writer.Close()
+                Dim f As New BinaryFormatter
+                f.Serialize(writer, Me)
+            End Using
         End Sub
         ''' <summary>
         ''' Me is ignored, and the value read from fileName is returned.

@@ -25,10 +25,13 @@ Public Class LocalFirmwareUpdateFile
                     BinData = br.ReadBytes(br.BaseStream.Length - br.BaseStream.Position)
                 Catch ex As Exception
                     Trace.WriteLine("Erreur format fichier " & path)
+                    ' A file that can't be read whole leaves no data, which Save refuses.
+                    BinData = Nothing
                 End Try
                 br.Close()
             Catch ex As Exception
                 Trace.WriteLine("Erreur ouverture fichier " & path)
+                BinData = Nothing
             End Try
         End SyncLock
     End Sub

@@ -32,6 +32,7 @@ Public Class MediaPlayer
 
     Private _mediaState As MediaState
     Private _mediaPlayerMouseInside As Boolean
+    Private _messageFilter As IMessageFilter
 
     Private WithEvents _gaugeCollection As GaugeCollection
     Friend WithEvents PlayerBar As MediaPlayerBar
@@ -71,7 +72,8 @@ Public Class MediaPlayer
             AxWindowsMediaPlayer1.enableContextMenu = False
             AxWindowsMediaPlayer1.stretchToFit = True
 
-            Call Application.AddMessageFilter(New IgnoreMouseClickMessageFilter(Me, AxWindowsMediaPlayer1))
+            _messageFilter = New IgnoreMouseClickMessageFilter(Me, AxWindowsMediaPlayer1)
+            Call Application.AddMessageFilter(_messageFilter)
 
             ' FFmpegMediaInfo and the player bar exist only at run time. In the designer
             ' _mediaInfos stays Nothing, which the SizeChanged handler relies on.
@@ -100,6 +102,11 @@ Public Class MediaPlayer
         AxWindowsMediaPlayer1.SendToBack()
         ' Gauges added before the handle existed now receive the real bounds.
         OnVideoBoundsChanged(VideoBounds)
+    End Sub
+
+    Private Sub MediaPlayer_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        ' The application-wide filter would otherwise keep the disposed player alive.
+        Application.RemoveMessageFilter(_messageFilter)
     End Sub
 
     Private Sub MediaPlayer_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged

@@ -1011,8 +1011,9 @@ Public Class PanelVideoPerf
         Try
 
             _dialogSaveMotionFile.Title = ResourceManager.GetText("file_system", "save_as")
-            ' Falls back to the last opened file's name when no save directory has been stored.
-            _dialogSaveMotionFile.InitialDirectory = _privateProfile.GetString("DIR", "Save3DMS", _dialogOpenMotionFile.FileName)
+            ' Falls back to the folder of the last file opened by the dialog when no save directory
+            ' has been stored.
+            _dialogSaveMotionFile.InitialDirectory = _privateProfile.GetString("DIR", "Save3DMS", If(_dialogOpenMotionFile.FileName = String.Empty, String.Empty, Path.GetDirectoryName(_dialogOpenMotionFile.FileName)))
             _dialogSaveMotionFile.Filter = ResourceManager.GetText("file_system", "3dms_file_filter", "|*.ra1")
             _dialogSaveMotionFile.FileName = fileName
 
