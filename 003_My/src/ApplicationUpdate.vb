@@ -31,8 +31,8 @@ Public Class ApplicationUpdate
                 writer.Close()
             End Try
 
-            ' lance le setup, before the success is raised, so a setup that can't start raises
-            ' only the failure
+            ' lance le setup
+            ' It starts before the success is raised, so a setup that can't start raises only the failure.
             System.Diagnostics.Process.Start(updateFileDestination)
 
             OnDownloadSucceeded()
