@@ -21,7 +21,7 @@ Public Class BoxMapDataPerf
         InitializeComponent()
 
         ' Evénement sur l'ajout d'un contrôle ('contrôle ajouté')
-        AddHandler ControlAdded, AddressOf BoxMapDataPef_ControlAdded
+        AddHandler ControlAdded, AddressOf BoxMapDataPerf_ControlAdded
 
     End Sub
 
@@ -30,7 +30,7 @@ Public Class BoxMapDataPerf
     ''' handler is attached after InitializeComponent, so the cursor added there never passes
     ''' through here.
     ''' </summary>
-    Private Sub BoxMapDataPef_ControlAdded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ControlEventArgs)
+    Private Sub BoxMapDataPerf_ControlAdded(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ControlEventArgs)
         ' Si c'est un tag...
         If e.Control.GetType Is GetType(BoxMarker) Then
             ' ...le désactiver
