@@ -656,13 +656,13 @@ Public Class PanelDataPerf
                 Return True
             End If
 
-            Dim flag As Boolean = False
+            Dim modified As Boolean = False
             ' This mirrors what OnSave writes, so a run that was just saved compares as
             ' unmodified.
-            flag = flag Or Not SelectedMotionFile.MapPath.Equals(If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), "*"))
-            flag = flag Or Not SelectedMotionFile.ChronoType = CByte(ToolStripButtonChronoType1.SelectedChronoType)
+            modified = modified Or Not SelectedMotionFile.MapPath.Equals(If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), "*"))
+            modified = modified Or Not SelectedMotionFile.ChronoType = CByte(ToolStripButtonChronoType1.SelectedChronoType)
 
-            Return flag
+            Return modified
         Catch ex As Exception
             'DO NOTHING
         End Try
