@@ -233,7 +233,7 @@ Public Class PanelDataPerf
                         Case ChronoType.GPS
                             ' GPS lap times come from the map markers, the recorded data and the
                             ' track width of the map.
-                            results = ChronoGpsCalculation.GetResults(SelectedMapFile.MarkerGpsList, SelectedMotionFile.DataAcqList, SelectedMapFile.TrackWidth, 3.0)
+                            results = ChronoGpsCalculation.GetResults(SelectedMapFile.MarkerGpsList, SelectedMotionFile.DataAcqList, SelectedMapFile.TrackWidth, GlobalDefinition.GPS_PRECISION)
                             gpsMarkerList = SelectedMapFile.MarkerGpsList
 
                         Case ChronoType.Magnetic
