@@ -109,7 +109,7 @@ Public Class PanelDataPerf
                     value.FlagNew = False
 
                     'Map
-                    If Not value.MapPath.Equals("*") Then
+                    If Not value.MapPath.Equals(GlobalDefinition.NONE_MAP_ID) Then
                         Dim fullMapFilePath As String = MapFile.MakeFullMapFilePath(GlobalDefinition.MAP_PATH, value.MapPath)
                         If IO.File.Exists(fullMapFilePath) Then
                             foundMapFile = New MapFile(fullMapFilePath)
@@ -511,7 +511,7 @@ Public Class PanelDataPerf
             ' The map is stored as a path relative to MAP_PATH, or "*" when there is no map.
             ' FileModified builds the same value for its comparison, so both places must change
             ' together.
-            SelectedMotionFile.MapPath = If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), "*")
+            SelectedMotionFile.MapPath = If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID)
             ' The chrono type is read from the toolbar button, not from _selectedChronoType,
             ' matching the comparison in FileModified.
             SelectedMotionFile.ChronoType = CByte(ToolStripButtonChronoType1.SelectedChronoType)
@@ -659,7 +659,7 @@ Public Class PanelDataPerf
             Dim modified As Boolean = False
             ' This mirrors what OnSave writes, so a run that was just saved compares as
             ' unmodified.
-            modified = modified Or Not SelectedMotionFile.MapPath.Equals(If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), "*"))
+            modified = modified Or Not SelectedMotionFile.MapPath.Equals(If(SelectedMapFile IsNot Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID))
             modified = modified Or Not SelectedMotionFile.ChronoType = CByte(ToolStripButtonChronoType1.SelectedChronoType)
 
             Return modified
