@@ -48,32 +48,32 @@ Public Class TipPerformance
 
         End Get
         Set(ByVal value As Point)
-            Dim point1 As Point = New Point(value.X + PositionOffset.X, _
+            Dim proposedLocation As Point = New Point(value.X + PositionOffset.X, _
                                             value.Y + PositionOffset.Y)
 
             ' Vérifier que le tooltip ne dépasse pas les limites de l'écran
-            If point1.X < Screen.FromControl(Me).Bounds.Left Then
+            If proposedLocation.X < Screen.FromControl(Me).Bounds.Left Then
                 PositionOffset.X = DEFAULT_POSITION_OFFSET
-            ElseIf point1.X + Width > Screen.FromControl(Me).Bounds.Right Then
+            ElseIf proposedLocation.X + Width > Screen.FromControl(Me).Bounds.Right Then
                 ' Moves the tooltip to the left of the pointer: with screen right 1920, width 154
                 ' and pointer X 1800, the offset becomes -170 and X becomes 1630.
                 PositionOffset.X = -DEFAULT_POSITION_OFFSET - Width
 
             End If
 
-            If point1.Y < Screen.FromControl(Me).Bounds.Top Then
+            If proposedLocation.Y < Screen.FromControl(Me).Bounds.Top Then
                 PositionOffset.Y = DEFAULT_POSITION_OFFSET
-            ElseIf point1.Y + Height > Screen.FromControl(Me).Bounds.Bottom Then
+            ElseIf proposedLocation.Y + Height > Screen.FromControl(Me).Bounds.Bottom Then
                 PositionOffset.Y = -DEFAULT_POSITION_OFFSET - Height
 
             End If
 
             ' Recomputed with the offset that may have just flipped.
-            Dim point2 As Point = New Point(value.X + PositionOffset.X, _
+            Dim newLocation As Point = New Point(value.X + PositionOffset.X, _
                                             value.Y + PositionOffset.Y)
 
             ' Re-positionner le control suivant la position de la souris
-            MyBase.Location = point2
+            MyBase.Location = newLocation
 
         End Set
 
