@@ -13,7 +13,7 @@ Public Class TipPerformance
     Dim PositionOffset As New Point(DEFAULT_POSITION_OFFSET, DEFAULT_POSITION_OFFSET)
     Dim LabelAngle As New Label With {.AutoSize = True, .Font = New Font("Microsoft Sans Serif", 9.0!), .ForeColor = Color.White}
 
-    Private Declare Function CreateRoundRectRgn Lib "gdi32" (ByVal Left As Integer, ByVal Top As Integer, ByVal Height As Integer, ByVal Width As Integer, ByVal WidthEllipse As Integer, ByVal HeightEllipse As Integer) As IntPtr
+    Private Declare Function CreateRoundRectRgn Lib "gdi32" (ByVal Left As Integer, ByVal Top As Integer, ByVal Right As Integer, ByVal Bottom As Integer, ByVal WidthEllipse As Integer, ByVal HeightEllipse As Integer) As IntPtr
     Private Declare Function SetWindowRgn Lib "user32" (ByVal hWnd As IntPtr, ByVal hRgn As IntPtr, ByVal bRedraw As Boolean) As Long
     Private Declare Function GetDesktopWindow Lib "user32" () As IntPtr
 
