@@ -449,8 +449,8 @@ Public Class PanelDataPerf
 
 #End Region
 
-#Region "PanelPerformance Events"
-    Private Sub PanelPerformance1_SelectedLapChanged(sender As Object, startTimestamp As UInt32, endTimestamp As UInt32) Handles DataGridViewChrono1.SelectedLapChanged
+#Region "DataGridViewChrono Events"
+    Private Sub DataGridViewChrono1_SelectedLapChanged(sender As Object, startTimestamp As UInt32, endTimestamp As UInt32) Handles DataGridViewChrono1.SelectedLapChanged
         Try
             If SelectedMotionFile Is Nothing Then
                 Return
