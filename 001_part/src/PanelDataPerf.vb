@@ -463,9 +463,9 @@ Public Class PanelDataPerf
                 ' acceleration narrowed to Single. The angle is set separately because the
                 ' constructor does not take it.
                 If motionMeasure.Timestamp >= startTimestamp And motionMeasure.Timestamp <= endTimestamp Then
-                    Dim motionMeasure2 As New DataAcq(motionMeasure.Timestamp, motionMeasure.Coordinate, CSng(motionMeasure.Speed), CSng(motionMeasure.Accel))
-                    motionMeasure2.Angle = CSng(motionMeasure.Angle)
-                    traceMotionMeasurementList.Add(motionMeasure2)
+                    Dim traceMeasure As New DataAcq(motionMeasure.Timestamp, motionMeasure.Coordinate, CSng(motionMeasure.Speed), CSng(motionMeasure.Accel))
+                    traceMeasure.Angle = CSng(motionMeasure.Angle)
+                    traceMotionMeasurementList.Add(traceMeasure)
                 End If
             Next
 
