@@ -571,17 +571,16 @@ Public Class PanelDataPerf
 
                 'FILE
                 Dim nameNoExtension As String = IO.Path.GetFileNameWithoutExtension(selectedFile)
-                Dim folderName As String = nameNoExtension
 
-                If DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "save_to_favourites"), folderName) <> DialogResult.OK Then
+                If DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "save_to_favourites"), nameNoExtension) <> DialogResult.OK Then
                     Return
                 End If
 
-                ' The file name is rebuilt from folderName after the dialog. If that file exists,
+                ' The file name is rebuilt from nameNoExtension after the dialog. If that file exists,
                 ' an error is shown and the dialog opens again; Cancel leaves without saving.
-                selectedFile = IO.Path.Combine(IO.Path.GetDirectoryName(selectedFile), IO.Path.ChangeExtension(folderName, ".ra1"))
+                selectedFile = IO.Path.Combine(IO.Path.GetDirectoryName(selectedFile), IO.Path.ChangeExtension(nameNoExtension, ".ra1"))
                 If IO.File.Exists(selectedFile) Then
-                    MessageBox.Show(Me, ResourceManager.GetText("file_system", "save_file_error_info", folderName) + vbCrLf + ResourceManager.GetText("file_system", "file_already_exits_info"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(Me, ResourceManager.GetText("file_system", "save_file_error_info", nameNoExtension) + vbCrLf + ResourceManager.GetText("file_system", "file_already_exits_info"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
                     Exit Do
                 End If
