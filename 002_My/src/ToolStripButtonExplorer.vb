@@ -169,8 +169,8 @@ Public Class ToolStripButtonExplorer
                 ' The trailing separator stops "C:\Data\Doc" from matching a path inside
                 ' "C:\Data\Docs". Math.Min keeps Substring within range when the path is shorter
                 ' than the folder prefix.
-                Dim d As String = itemPath & System.IO.Path.DirectorySeparatorChar
-                If StringExtension.PathEquals(path.Substring(0, Math.Min(path.Length, d.Length)), d) Then
+                Dim folderPrefix As String = itemPath & System.IO.Path.DirectorySeparatorChar
+                If StringExtension.PathEquals(path.Substring(0, Math.Min(path.Length, folderPrefix.Length)), folderPrefix) Then
                     Return Me.FindItem(item.DropDown, path, searchAllChildren)
                 End If
             End If
