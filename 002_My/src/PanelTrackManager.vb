@@ -570,19 +570,18 @@ Partial Public Class PanelTrackManager
                 ' 1.5" is proposed as "Run 1.map".
                 Dim pathName As String = IO.Path.Combine(MAP_PATH, IO.Path.ChangeExtension(fileName, ".map"))
                 pathName = Utils.FileAutoRename(pathName)
-                Dim fileName1 As String = Path.GetFileNameWithoutExtension(pathName)
-                Dim fileNameX As String = fileName1
+                Dim newName As String = Path.GetFileNameWithoutExtension(pathName)
 
-                If DialogExplorerCreateNew.ShowDialog(Me, GetText("file_system", "save_to_my_maps"), fileNameX) <> DialogResult.OK Then Exit Sub
+                If DialogExplorerCreateNew.ShowDialog(Me, GetText("file_system", "save_to_my_maps"), newName) <> DialogResult.OK Then Exit Sub
 
-                pathName = Path.Combine(Path.GetDirectoryName(pathName), Path.ChangeExtension(fileNameX, ".map"))
+                pathName = Path.Combine(Path.GetDirectoryName(pathName), Path.ChangeExtension(newName, ".map"))
 
                 If Not File.Exists(pathName) Then
                     OnSave(pathName)
                     Exit Sub
                 End If
 
-                MessageBox.Show(Me, GetText("file_system", "save_file_error_info", fileNameX) & vbCrLf & GetText("file_system", "file_already_exits_info"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(Me, GetText("file_system", "save_file_error_info", newName) & vbCrLf & GetText("file_system", "file_already_exits_info"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Loop
 
