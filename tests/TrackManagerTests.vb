@@ -46,7 +46,7 @@ Public Class TrackManagerTests
         _form.Controls.Add(panel)
         _form.Show()
         Application.DoEvents()
-        If mapPath IsNot Nothing Then Member(panel, "TreeViewExplorerMap1_SelectedPathChanged", Nothing, mapPath)
+        If mapPath IsNot Nothing Then Member(panel, "TreeViewExplorerMapFile1_SelectedFileChanged", Nothing, mapPath)
         Return panel
     End Function
 

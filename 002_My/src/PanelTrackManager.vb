@@ -191,7 +191,7 @@ Partial Public Class PanelTrackManager
         End Set
     End Property
 
-    Private Sub TreeViewExplorerTrackManager1_FileSystemFileModified(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemFileModified
+    Private Sub TreeViewExplorerMapFile1_FileSystemFileModified(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemFileModified
 
         If SelectedMapFile Is Nothing Then Exit Sub
 
@@ -201,7 +201,7 @@ Partial Public Class PanelTrackManager
         End If
     End Sub
 
-    Private Sub TreeViewExplorerTrackManager1_FileSystemElementCreated(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemElementCreated
+    Private Sub TreeViewExplorerMapFile1_FileSystemElementCreated(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemElementCreated
 
 
         If SelectedMapFile Is Nothing Then Exit Sub
@@ -210,7 +210,7 @@ Partial Public Class PanelTrackManager
 
     End Sub
 
-    Private Sub TreeViewExplorerTrackManager1_FileSystemElementMoved(sender As Object, oldPath As String, newPath As String) Handles TreeViewExplorerMapFile1.FileSystemElementMoved
+    Private Sub TreeViewExplorerMapFile1_FileSystemElementMoved(sender As Object, oldPath As String, newPath As String) Handles TreeViewExplorerMapFile1.FileSystemElementMoved
 
         If SelectedMapFile Is Nothing Then Exit Sub
 
@@ -222,7 +222,7 @@ Partial Public Class PanelTrackManager
 
     End Sub
 
-    Private Sub TreeViewExplorerTrackManager1_FileSystemElementRemoved(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemElementRemoved
+    Private Sub TreeViewExplorerMapFile1_FileSystemElementRemoved(sender As Object, path As String) Handles TreeViewExplorerMapFile1.FileSystemElementRemoved
 
         If SelectedMapFile Is Nothing Then Exit Sub
 
@@ -234,7 +234,7 @@ Partial Public Class PanelTrackManager
     ''' Deleting the selected file or a folder that contains it clears the selection without asking
     ''' to save.
     ''' </summary>
-    Private Sub TreeViewExplorerTrackManager1_ElementRemoved(sender As Object, path As String) Handles TreeViewExplorerMapFile1.ElementRemoved
+    Private Sub TreeViewExplorerMapFile1_ElementRemoved(sender As Object, path As String) Handles TreeViewExplorerMapFile1.ElementRemoved
 
         If SelectedMapFile Is Nothing Then Exit Sub
         If SelectedMapFile.Path.PathContains(path) Then
@@ -243,7 +243,7 @@ Partial Public Class PanelTrackManager
 
     End Sub
 
-    Private Sub TreeViewExplorerMap1_SelectedPathChanged(sender As System.Object, path As String) Handles TreeViewExplorerMapFile1.SelectedFileChanged
+    Private Sub TreeViewExplorerMapFile1_SelectedFileChanged(sender As System.Object, path As String) Handles TreeViewExplorerMapFile1.SelectedFileChanged
         ' The outer Try ends silently on any error, including one raised while asking to save the
         ' current map.
         Try
