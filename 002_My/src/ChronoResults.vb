@@ -121,7 +121,7 @@ Public Class ChronoLapResults
         End Get
     End Property
 
-    Public ReadOnly Property TimeFromBegining As UInteger
+    Public ReadOnly Property TimeFromBeginning As UInteger
         Get
             Return Me.EndTimestamp 'for now
         End Get

@@ -101,10 +101,10 @@ Public Class DataGridViewChrono
                         End If
                     End If
 
-                    If lapResult.TimeFromBegining = 0 Or lapResult.TimeFromBegining = UInteger.MaxValue Then
+                    If lapResult.TimeFromBeginning = 0 Or lapResult.TimeFromBeginning = UInteger.MaxValue Then
                         row.Add(String.Empty)
                     Else
-                        row.Add(FormatTimeSpan(TimeSpan.FromMilliseconds(CDbl(lapResult.TimeFromBegining))))
+                        row.Add(FormatTimeSpan(TimeSpan.FromMilliseconds(CDbl(lapResult.TimeFromBeginning))))
                     End If
 
                     If lapResult.Time = 0 Or lapResult.Time = UInteger.MaxValue Then
