@@ -59,15 +59,15 @@ Public Class BoxMapTrackManager
 
     Private Sub ToolStripMenuItemChangeCoordinate_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemChangeCoordinate.Click
         'Controle du déclencheur
-        Dim Item As ContextMenuStrip = CType(sender, ToolStripMenuItem).Owner
+        Dim MarkerMenu As ContextMenuStrip = CType(sender, ToolStripMenuItem).Owner
         ' SourceControl is the control the menu was opened on; anything other than a BoxMarker is
         ' ignored.
-        If (Item.SourceControl.GetType IsNot GetType(BoxMarker)) Then
+        If (MarkerMenu.SourceControl.GetType IsNot GetType(BoxMarker)) Then
             Return
         End If
 
         'Modifie les informations du marker
-        Dim Marker As BoxMarker = Item.SourceControl
+        Dim Marker As BoxMarker = MarkerMenu.SourceControl
         With Marker
             DialogMarkerGpsCoordinate.ShowDialog(Me, ResourceManager.GetText("gps_marker", "gps_coordinates"), .Coordinate)
         End With
@@ -75,12 +75,12 @@ Public Class BoxMapTrackManager
 
     Private Sub ToolStripMenuItemDelete_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItemDelete.Click
         'Controle du déclencheur
-        Dim Item As ContextMenuStrip = CType(sender, ToolStripMenuItem).Owner
-        If (Item.SourceControl.GetType IsNot GetType(BoxMarker)) Then
+        Dim MarkerMenu As ContextMenuStrip = CType(sender, ToolStripMenuItem).Owner
+        If (MarkerMenu.SourceControl.GetType IsNot GetType(BoxMarker)) Then
             Return
         End If
 
-        RemoveMarker(Item.SourceControl)
+        RemoveMarker(MarkerMenu.SourceControl)
     End Sub
 
     ''' <summary>
