@@ -39,18 +39,18 @@ Public Class ToolStripMarkerGPS
     ' ------------------------------------------------------------
 
     Private Sub ToolStripButtonMarkerStartAdd_Click(sender As Object, e As EventArgs) Handles ToolStripButtonMarkerStartAdd.Click
-        Dim m_Marker As BoxMarker = Me.BoxMap.AddBoxMarker(GpsMarkerType.TypeStart, New GeoGraphics(Me.BoxMap.Size, Me.BoxMap.DisplayBounds, Me.BoxMap.Orientation).GetCoordinateFromPoint(New PointF(10.5625, 48.140625)))
+        Dim marker As BoxMarker = Me.BoxMap.AddBoxMarker(GpsMarkerType.TypeStart, New GeoGraphics(Me.BoxMap.Size, Me.BoxMap.DisplayBounds, Me.BoxMap.Orientation).GetCoordinateFromPoint(New PointF(10.5625, 48.140625)))
         ' Focus goes to the new marker only when one was returned; the focus lets the Delete key
         ' reach it.
-        If (m_Marker IsNot Nothing) Then
-            m_Marker.Focus()
+        If (marker IsNot Nothing) Then
+            marker.Focus()
         End If
     End Sub
 
     Private Sub ToolStripButtonMarkerTimeAdd_Click(sender As Object, e As EventArgs) Handles ToolStripButtonMarkerTimeAdd.Click
-        Dim m_Marker As BoxMarker = Me.BoxMap.AddBoxMarker(GpsMarkerType.TypeTime, New GeoGraphics(Me.BoxMap.Size, Me.BoxMap.DisplayBounds, Me.BoxMap.Orientation).GetCoordinateFromPoint(New PointF(10.5625, 48.140625)))
-        If (m_Marker IsNot Nothing) Then
-            m_Marker.Focus()
+        Dim marker As BoxMarker = Me.BoxMap.AddBoxMarker(GpsMarkerType.TypeTime, New GeoGraphics(Me.BoxMap.Size, Me.BoxMap.DisplayBounds, Me.BoxMap.Orientation).GetCoordinateFromPoint(New PointF(10.5625, 48.140625)))
+        If (marker IsNot Nothing) Then
+            marker.Focus()
         End If
     End Sub
 
