@@ -70,7 +70,7 @@ Public Class DialogMarkerGpsCoordinate
         SignCount = 0
 
         TextBox = CType(sender, TextBox)
-        Position = CType(TextBox.SelectionStart, Integer)
+        Position = TextBox.SelectionStart
 
         ' Changement des séparateurs décimaux possibles (,et .) par celui du système 
         ' en cours pour les traiter ensemble
