@@ -212,8 +212,8 @@ Public Class Form1
     Private Sub TreeViewExplorer_MapFileMoved(sender As Object, oldPath As String, newPath As String)
 
         Dim rootDirectory As String = CType(sender, TreeViewExplorerMapFile).RootDirectory
-        Dim oldName As String = MapFile.MakeShortMapFilePath(CType(sender, TreeViewExplorerMapFile).RootDirectory, oldPath)
-        Dim newName As String = MapFile.MakeShortMapFilePath(CType(sender, TreeViewExplorerMapFile).RootDirectory, newPath)
+        Dim oldName As String = MapFile.MakeShortMapFilePath(rootDirectory, oldPath)
+        Dim newName As String = MapFile.MakeShortMapFilePath(rootDirectory, newPath)
         ' The names are computed here, and the scan of every recording runs on a separate thread.
         Dim thread As New Threading.Thread(Sub() Me.UpdateMotionFileSelectedMap(oldName, newName))
         thread.Start()
