@@ -335,7 +335,7 @@ Public Class Form1
         If Not intersect.Width >= 100 Or Not intersect.Height >= 100 Then Me.Location = New Point(0, 0) 'Si pas visible on met la fenetre dans le coin superieur gauche    
 
         'Restaure l'état de la fenêtre
-        Me.WindowState = _privateProfile.GetInteger("FORM", "State", 0)
+        Me.WindowState = _privateProfile.GetInteger("FORM", "State", FormWindowState.Normal)
     End Sub
 
 
