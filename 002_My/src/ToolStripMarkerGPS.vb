@@ -63,7 +63,7 @@ Public Class ToolStripMarkerGPS
     Private Sub BoxMap_MarkerChanged(ByVal BoxMarker As BoxMarker) Handles BoxMap.MarkerAdded, BoxMap.MarkerRemoved
         Dim lstGpsMarkerStartButton As Generic.List(Of GpsMarker) = Me.BoxMap.MarkerGpsList.FindAll(Function(x) x.Type = GpsMarkerType.TypeStart)
         Dim lstGpsMarkerTimeButton As Generic.List(Of GpsMarker) = Me.BoxMap.MarkerGpsList.FindAll(Function(x) x.Type = GpsMarkerType.TypeTime)
-        ToolStripButtonMarkerStartAdd.Enabled = lstGpsMarkerStartButton.Count < 1
-        ToolStripButtonMarkerTimeAdd.Enabled = lstGpsMarkerStartButton.Count > 0 And lstGpsMarkerTimeButton.Count < 6
+        ToolStripButtonMarkerStartAdd.Enabled = lstGpsMarkerStartButton.Count < BoxMapTrackManager.MARKER_START_COUNT_MAX
+        ToolStripButtonMarkerTimeAdd.Enabled = lstGpsMarkerStartButton.Count > 0 And lstGpsMarkerTimeButton.Count < BoxMapTrackManager.MARKER_TIME_COUNT_MAX
     End Sub
 End Class
