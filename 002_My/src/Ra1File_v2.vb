@@ -118,9 +118,7 @@ Public Class Ra1File_v2
                         stream.Close()
                         Return Ra1File.GetFlagNewValue(filePath)
                     ElseIf String.Compare(version, CurrentVersion) = 0 Then
-                        Dim flagNew = reader.ReadBoolean()
-
-                        result = flagNew
+                        result = reader.ReadBoolean()
                     Else
                         _lastError = ResourceManager.GetText("file_system", "open_file_error_info", IO.Path.GetFileNameWithoutExtension(filePath)) + vbCrLf +
                             ResourceManager.GetText("file_system", "incorrect_file_version_info")
@@ -214,8 +212,7 @@ Public Class Ra1File_v2
                         Return Ra1File.GetMapPath(filePath)
                     ElseIf String.Compare(version, CurrentVersion) = 0 Then
                         Dim flagNew = reader.ReadBoolean()
-                        Dim mapPath = reader.ReadString()
-                        result = mapPath
+                        result = reader.ReadString()
                     Else
                         _lastError = ResourceManager.GetText("file_system", "open_file_error_info", IO.Path.GetFileNameWithoutExtension(filePath)) + vbCrLf +
                             ResourceManager.GetText("file_system", "incorrect_file_version_info")
