@@ -350,13 +350,11 @@ Public Class ToolStripButtonExplorer
             ' 5 pixels above the display rectangle, outside the item area, and the cursor is then
             ' moved back.
             If (delta > 0) And Not dropDown.DisplayRectangle.Contains(dropDown.DisplayRectangle.X, firstItemRectangle.Top) Then
-                Dim p As New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Top - 5)
-                Cursor.Position = p
+                Cursor.Position = New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Top - 5)
                 Utils.DoMouseClick(Cursor.Position)
                 Cursor.Position = cursorPosition
             ElseIf (delta < 0) And Not dropDown.DisplayRectangle.Contains(dropDown.DisplayRectangle.X, lastItemRectangle.Bottom - 1) Then
-                Dim p As New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Bottom + 5)
-                Cursor.Position = p
+                Cursor.Position = New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Bottom + 5)
                 Utils.DoMouseClick(Cursor.Position)
                 Cursor.Position = cursorPosition
             End If
