@@ -169,8 +169,8 @@ Public Class ToolStripButtonExplorer
                 ' The trailing separator stops "C:\Data\Doc" from matching a path inside
                 ' "C:\Data\Docs". Math.Min keeps Substring within range when the path is shorter
                 ' than the folder prefix.
-                Dim d As String = itemPath & System.IO.Path.DirectorySeparatorChar
-                If StringExtension.PathEquals(path.Substring(0, Math.Min(path.Length, d.Length)), d) Then
+                Dim folderPrefix As String = itemPath & System.IO.Path.DirectorySeparatorChar
+                If StringExtension.PathEquals(path.Substring(0, Math.Min(path.Length, folderPrefix.Length)), folderPrefix) Then
                     Return Me.FindItem(item.DropDown, path, searchAllChildren)
                 End If
             End If
@@ -350,13 +350,11 @@ Public Class ToolStripButtonExplorer
             ' 5 pixels above the display rectangle, outside the item area, and the cursor is then
             ' moved back.
             If (delta > 0) And Not dropDown.DisplayRectangle.Contains(dropDown.DisplayRectangle.X, firstItemRectangle.Top) Then
-                Dim p As New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Top - 5)
-                Cursor.Position = p
+                Cursor.Position = New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Top - 5)
                 Utils.DoMouseClick(Cursor.Position)
                 Cursor.Position = cursorPosition
             ElseIf (delta < 0) And Not dropDown.DisplayRectangle.Contains(dropDown.DisplayRectangle.X, lastItemRectangle.Bottom - 1) Then
-                Dim p As New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Bottom + 5)
-                Cursor.Position = p
+                Cursor.Position = New Point(toolStripDropDownScreen.Left + toolStripDropDownScreen.Width \ 2, toolStripDropDownScreen.Bottom + 5)
                 Utils.DoMouseClick(Cursor.Position)
                 Cursor.Position = cursorPosition
             End If
