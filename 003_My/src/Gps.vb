@@ -33,8 +33,8 @@ Public Class Gps
         c *= c
         ' This is the haversine formula on a sphere of radius 6371007.2 m. Two points one degree
         ' of latitude apart give about 111,195 m.
-        Dim num6 As Double = a + ((Cos(GPS.DegreesToRadians(CoordinateA.Latitude)) * Cos(GPS.DegreesToRadians(CoordinateB.Latitude))) * c)
-        Dim dAngle As Double = 2 * Asin(Sqrt(num6))
+        Dim haversine As Double = a + ((Cos(GPS.DegreesToRadians(CoordinateA.Latitude)) * Cos(GPS.DegreesToRadians(CoordinateB.Latitude))) * c)
+        Dim dAngle As Double = 2 * Asin(Sqrt(haversine))
         Return dAngle * 6371007.2
     End Function
     Public Shared Function GetAngleB(ByVal CoordinateA As GeoCoordinate, ByVal CoordinateB As GeoCoordinate, ByVal CoordinateC As GeoCoordinate) As Double
