@@ -108,7 +108,7 @@ Public Class GaugeMap
         If Not bounds.Valid Or areaSize.Width <= 0 Or areaSize.Height <= 0 Then Return
 
         Dim northSouth As Double = bounds.NorthSouthDistance
-        Dim westEast As Double = bounds.WestEastlDistance
+        Dim westEast As Double = bounds.WestEastDistance
         Dim marginNorthSouth As Double = Math.Max(0.0, westEast * areaSize.Height / areaSize.Width - northSouth)
         Dim marginWestEast As Double = Math.Max(0.0, northSouth * areaSize.Width / areaSize.Height - westEast)
         bounds = bounds.Inflate(marginNorthSouth / 2.0, marginWestEast / 2.0)

@@ -245,7 +245,7 @@ Public Class Gps
         ''' This is measured along the north edge, so it equals the south edge's length only when
         ''' North and South lie equally far from the equator.
         ''' </summary>
-        Public ReadOnly Property WestEastlDistance() As Double
+        Public ReadOnly Property WestEastDistance() As Double
             Get
                 Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p1 As GeoCoordinate = p
