@@ -35,11 +35,11 @@ Public Class BoxGeoScale
         ' At 90 and 270 degrees the control's width spans north-south. For example, 2000 m over
         ' 800 px gives 250 m. Values above 1000 switch to km with one decimal, such as 1500 giving
         ' "1.5km".
-        Dim num As Double = If((orientation = 90.0 Or orientation = 270.0), ((geoBounds.NorthSouthDistance / imageSize.Width) * SCALE_WIDTH), ((geoBounds.WestEastDistance / imageSize.Width) * SCALE_WIDTH))
-        If (num <= 1000.0) Then
-            SetScaleText(num.ToString("0") + "m")
+        Dim distance As Double = If((orientation = 90.0 Or orientation = 270.0), ((geoBounds.NorthSouthDistance / imageSize.Width) * SCALE_WIDTH), ((geoBounds.WestEastDistance / imageSize.Width) * SCALE_WIDTH))
+        If (distance <= 1000.0) Then
+            SetScaleText(distance.ToString("0") + "m")
         Else
-            SetScaleText((num / 1000.0).ToString("0.0") + "km")
+            SetScaleText((distance / 1000.0).ToString("0.0") + "km")
         End If
     End Sub
 
