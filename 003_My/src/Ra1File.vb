@@ -379,7 +379,7 @@ Partial Public Class Ra1File
     ''' the flag already had the requested value and nothing was written.
     ''' </summary>
     Public Shared Function SetFlagNewValue(ByVal filePath As String, ByVal value As Boolean) As Boolean
-        Dim resltFlag As Boolean = False
+        Dim resultFlag As Boolean = False
         Dim fs As FileStream
         Dim br As BinaryReader
         Dim bw As BinaryWriter
@@ -441,7 +441,7 @@ Partial Public Class Ra1File
 
                 End If
 
-                resltFlag = True
+                resultFlag = True
             Catch ex As Exception
                 _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(filePath)) + vbCrLf + ResourceManager.GetText("file_system", "invalid_file_format_info")
             End Try
@@ -451,7 +451,7 @@ Partial Public Class Ra1File
             _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(filePath))
         End Try
 
-        Return resltFlag
+        Return resultFlag
     End Function
 
     ''' <summary>
@@ -517,7 +517,7 @@ Partial Public Class Ra1File
     ''' the path was already equal.
     ''' </summary>
     Public Shared Function SetMapPath(ByVal filePath As String, ByVal value As String) As Boolean
-        Dim resltFlag As Boolean = False
+        Dim resultFlag As Boolean = False
         Dim fs As FileStream
         Dim br As BinaryReader
         Dim bw As BinaryWriter
@@ -573,7 +573,7 @@ Partial Public Class Ra1File
                     fs.SetLength(fs.Position)
                 End If
 
-                resltFlag = True
+                resultFlag = True
             Catch ex As Exception
                 _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(filePath)) + vbCrLf + ResourceManager.GetText("file_system", "invalid_file_format_info")
             End Try
@@ -583,7 +583,7 @@ Partial Public Class Ra1File
             _lastError = ResourceManager.GetText("file_system", "open_file_error_info", System.IO.Path.GetFileNameWithoutExtension(filePath))
         End Try
 
-        Return resltFlag
+        Return resultFlag
     End Function
 
     ''' <summary>
