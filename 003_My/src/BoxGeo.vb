@@ -168,13 +168,13 @@ Public Class BoxGeo
         ' 25-pixel step into a geographic offset under the current orientation.
         Dim _geoLocation As Gps.GeoCoordinate = gr.GetCoordinateFromPoint(Point.Empty)
         Dim geoTranslation As Gps.GeoCoordinate = gr.GetCoordinateFromPoint(translate)
-        Dim geoTanslate As Gps.GeoCoordinate = New Gps.GeoCoordinate(_geoLocation.Longitude - geoTranslation.Longitude, _geoLocation.Latitude - geoTranslation.Latitude)
+        Dim geoTranslate As Gps.GeoCoordinate = New Gps.GeoCoordinate(_geoLocation.Longitude - geoTranslation.Longitude, _geoLocation.Latitude - geoTranslation.Latitude)
 
         Dim _displayB As New Gps.GeoBounds
-        _displayB.East = Me.DisplayBounds.East + geoTanslate.Longitude
-        _displayB.West = Me.DisplayBounds.West + geoTanslate.Longitude
-        _displayB.North = Me.DisplayBounds.North + geoTanslate.Latitude
-        _displayB.South = Me.DisplayBounds.South + geoTanslate.Latitude
+        _displayB.East = Me.DisplayBounds.East + geoTranslate.Longitude
+        _displayB.West = Me.DisplayBounds.West + geoTranslate.Longitude
+        _displayB.North = Me.DisplayBounds.North + geoTranslate.Latitude
+        _displayB.South = Me.DisplayBounds.South + geoTranslate.Latitude
         Dim _base As Gps.GeoBounds = Me.GetBaseBounds(Me.MapBounds)
 
         ' Only the ratios are set here. UpdateDisplayBounds clamps them, so panning stops at the
@@ -207,13 +207,13 @@ Public Class BoxGeo
             Dim gr As New GeoGraphics(Me.Size, Me.DisplayBounds, Me.Orientation)
             Dim _geoLocation As Gps.GeoCoordinate = Me._mouseGeoLocation
             Dim _geoTranslation As Gps.GeoCoordinate = gr.GetCoordinateFromPoint(e.Location)
-            Dim geoTanslate As Gps.GeoCoordinate = New Gps.GeoCoordinate(_geoLocation.Longitude - _geoTranslation.Longitude, _geoLocation.Latitude - _geoTranslation.Latitude)
+            Dim geoTranslate As Gps.GeoCoordinate = New Gps.GeoCoordinate(_geoLocation.Longitude - _geoTranslation.Longitude, _geoLocation.Latitude - _geoTranslation.Latitude)
 
             Dim _displayB As New Gps.GeoBounds
-            _displayB.East = Me.DisplayBounds.East + geoTanslate.Longitude
-            _displayB.West = Me.DisplayBounds.West + geoTanslate.Longitude
-            _displayB.North = Me.DisplayBounds.North + geoTanslate.Latitude
-            _displayB.South = Me.DisplayBounds.South + geoTanslate.Latitude
+            _displayB.East = Me.DisplayBounds.East + geoTranslate.Longitude
+            _displayB.West = Me.DisplayBounds.West + geoTranslate.Longitude
+            _displayB.North = Me.DisplayBounds.North + geoTranslate.Latitude
+            _displayB.South = Me.DisplayBounds.South + geoTranslate.Latitude
             Dim _base As Gps.GeoBounds = Me.GetBaseBounds(Me.MapBounds)
 
             Me._geoRatioEast = (_displayB.East - _base.East) / (_displayB.East - _displayB.West)
