@@ -21,7 +21,7 @@ Public Class RmoFile
     Public Const FileExtension As String = ".rmo"
     Private _path As String = String.Empty
     Private _motionList As New List(Of DataAcq)
-    Private _ChronomagneticList As New List(Of ChronoMeasurement)
+    Private _chronoMagneticList As New List(Of ChronoMeasurement)
 #End Region ' Members
 
 #Region "Constructors"
@@ -130,10 +130,10 @@ Public Class RmoFile
 
     Public Property ChronoMagneticList() As List(Of ChronoMeasurement)
         Get
-            Return _ChronomagneticList
+            Return _chronoMagneticList
         End Get
         Set(ByVal value As List(Of ChronoMeasurement))
-            _ChronomagneticList = value
+            _chronoMagneticList = value
         End Set
     End Property
 
