@@ -25,7 +25,7 @@ Public Class YzfFile
 
     Public Shared Function ExportToRa1(ByVal yzfFilePath As String, ByVal ra1FilePath As String) As Boolean
 
-        Dim ra1Reader As BinaryReader = Nothing
+        Dim yzfReader As BinaryReader = Nothing
         Dim ra1Writer As BinaryWriter = Nothing
 
         Dim Result As Boolean = False
@@ -36,58 +36,58 @@ Public Class YzfFile
         _lastError = String.Empty
 
         Try
-            ra1Reader = New BinaryReader(New FileStream(yzfFilePath, FileMode.Open, FileAccess.Read))
+            yzfReader = New BinaryReader(New FileStream(yzfFilePath, FileMode.Open, FileAccess.Read))
 
             Try
-                Dim fileVersion As String = ra1Reader.ReadNullTerminatedString
+                Dim fileVersion As String = yzfReader.ReadNullTerminatedString
                 ' Versions are compared as text, not as numbers. Only files whose version sorts at
                 ' or below CurrentVersion are read.
                 If String.Compare(fileVersion, CurrentVersion) <= 0 Then
 
-                    While ra1Reader.BaseStream.Position < ra1Reader.BaseStream.Length
+                    While yzfReader.BaseStream.Position < yzfReader.BaseStream.Length
 
-                        Dim newRecordType As Byte = ra1Reader.ReadByte()
+                        Dim newRecordType As Byte = yzfReader.ReadByte()
 
                         Select Case newRecordType
                             Case RecordId.MOTION_RECORD
 
                                 ' The length byte is consumed, but the fields are always read at
                                 ' fixed sizes: 4 + 4 + 4 + 2 + 1 + 1 + 1 = 17 bytes.
-                                Dim newDataLen As Byte = ra1Reader.ReadByte()
+                                Dim newDataLen As Byte = yzfReader.ReadByte()
 
                                 Dim MotionRecordTemp As New DataAcq
 
-                                MotionRecordTemp.Timestamp = ra1Reader.ReadUInt32()
-                                MotionRecordTemp.Coordinate.Longitude = ra1Reader.ReadSingle()
-                                MotionRecordTemp.Coordinate.Latitude = ra1Reader.ReadSingle()
-                                MotionRecordTemp.SpeedRaw = ra1Reader.ReadUInt16()
+                                MotionRecordTemp.Timestamp = yzfReader.ReadUInt32()
+                                MotionRecordTemp.Coordinate.Longitude = yzfReader.ReadSingle()
+                                MotionRecordTemp.Coordinate.Latitude = yzfReader.ReadSingle()
+                                MotionRecordTemp.SpeedRaw = yzfReader.ReadUInt16()
                                 ' A signed byte is scaled so that ±127 maps to
                                 ' ±MotionRecordAngleMax. A raw 127 gives 90 and a raw -64 gives
                                 ' about -45.35. The two accelerations below map ±127 to ±2 the
                                 ' same way.
-                                MotionRecordTemp.AngleX = ra1Reader.ReadSByte() / (SByte.MaxValue / MotionRecordAngleMax)
-                                MotionRecordTemp.AccelRawX = ra1Reader.ReadSByte() / (SByte.MaxValue / MotionRecordAccelMax)
-                                MotionRecordTemp.AccelY = ra1Reader.ReadSByte() / (SByte.MaxValue / MotionRecordAccelMax)
+                                MotionRecordTemp.AngleX = yzfReader.ReadSByte() / (SByte.MaxValue / MotionRecordAngleMax)
+                                MotionRecordTemp.AccelRawX = yzfReader.ReadSByte() / (SByte.MaxValue / MotionRecordAccelMax)
+                                MotionRecordTemp.AccelY = yzfReader.ReadSByte() / (SByte.MaxValue / MotionRecordAccelMax)
 
                                 MotionList.Add(MotionRecordTemp)
 
                             Case RecordId.CHRONO_MAGNETIC_RECORD
 
-                                Dim newDataLen As Byte = ra1Reader.ReadByte()
+                                Dim newDataLen As Byte = yzfReader.ReadByte()
 
                                 Dim ChronoRecordTemp As New ChronoMeasurement
-                                ChronoRecordTemp.Timestamp = ra1Reader.ReadUInt32()
+                                ChronoRecordTemp.Timestamp = yzfReader.ReadUInt32()
 
                                 MagneticChronoList.Add(ChronoRecordTemp)
 
                             Case Else
                                 Trace.WriteLine("YzfFile.New - Record Id unknow")
 
-                                Dim newDataLen As Byte = ra1Reader.ReadByte()
+                                Dim newDataLen As Byte = yzfReader.ReadByte()
 
                                 ' Unknown record types are skipped by their stated length, so new
                                 ' record types do not stop the parse.
-                                ra1Reader.BaseStream.Position += newDataLen 'pour eviter les AvAddOn si changement
+                                yzfReader.BaseStream.Position += newDataLen 'pour eviter les AvAddOn si changement
                         End Select
 
                     End While
@@ -104,7 +104,7 @@ Public Class YzfFile
                     ResourceManager.GetText("file_system", "invalid_file_format_info")
             End Try
 
-            ra1Reader.Close()
+            yzfReader.Close()
 
         Catch ex As Exception 'si une erreur se produit
             _lastError = ResourceManager.GetText("file_system", "open_file_error_info", Path.GetFileNameWithoutExtension(yzfFilePath))
