@@ -59,10 +59,10 @@ Public Class Gps
         Return RadiansToDegrees(Math.Acos(cos) + GPS.DegreesToRadians(Latitude))
     End Function
     Public Function GetLongitudeDistance(ByVal Coordinate As System.Drawing.PointF, ByVal Lng As Double) As Double
-        Dim lat1 As Double = GPS.DegreesToRadians(Coordinate.X)
+        Dim lon1 As Double = GPS.DegreesToRadians(Coordinate.X)
         Dim lat2 As Double = GPS.DegreesToRadians(Coordinate.Y)
         Dim lon2 As Double = GPS.DegreesToRadians(Lng)
-        Dim val As Double = ((Math.Sin(lat2) * Math.Sin(lat2)) + ((Math.Cos(lat2) * Math.Cos(lat2)) * Math.Cos(lon2 - lat1)))
+        Dim val As Double = ((Math.Sin(lat2) * Math.Sin(lat2)) + ((Math.Cos(lat2) * Math.Cos(lat2)) * Math.Cos(lon2 - lon1)))
         'Math.Acos requires that -1<=d<=1 
         ' but in some rare cases when the points are very close together, d is not within this range. 
         'If not corrected, the result would be indeterminate. 
