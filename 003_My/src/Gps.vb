@@ -132,7 +132,7 @@ Public Class Gps
         ''' Fields are set directly, bypassing the setters' clamping, so out-of-range values read
         ''' from a stream are kept.
         ''' </summary>
-        Public Sub New(ByVal info As SerializationInfo, ByVal [text] As StreamingContext)
+        Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             Me._longitude = CDbl(info.GetDouble("Longitude"))
             Me._latitude = CDbl(info.GetDouble("Latitude"))
 
@@ -212,7 +212,7 @@ Public Class Gps
         ''' <summary>
         ''' Keys must match those written in GetObjectData, and their read order does not matter.
         ''' </summary>
-        Public Sub New(ByVal info As SerializationInfo, ByVal [text] As StreamingContext)
+        Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
             Me.North = CDbl(info.GetDouble("North"))
             Me.South = CDbl(info.GetDouble("South"))
             Me.East = CDbl(info.GetDouble("East"))
