@@ -55,7 +55,7 @@ Public Class NmeaFile
 
             ' Décomposition de données et initialisation des points de la liste
             Dim nmeaMessage As String = line.Substring(1, line.Length - 6)
-            Dim strCta() As String = nmeaMessage.Split(","c)
+            Dim fields() As String = nmeaMessage.Split(","c)
 
             ' A parse failure, such as empty fields when the receiver has no fix, drops only that
             ' line.
@@ -64,23 +64,23 @@ Public Class NmeaFile
                 Dim coordinate As GeoCoordinate = Nothing
                 ' GGA holds latitude in field 2 and longitude in field 4; RMC has a status field
                 ' first, shifting them to 3 and 5.
-                If strCta(0).Equals(MESSAGE_GGA) Then
+                If fields(0).Equals(MESSAGE_GGA) Then
                     ' Degrees-and-minutes to degrees: "4807.038" gives 48 + 7.038 / 60 = 48.1173.
-                    coordinate.Latitude = Convert.ToSingle(strCta(2).Substring(0, 2))
-                    coordinate.Latitude += Convert.ToSingle(strCta(2).Substring(2), CultureInfo.InvariantCulture) / 60.0F ' Conversion en degrés
+                    coordinate.Latitude = Convert.ToSingle(fields(2).Substring(0, 2))
+                    coordinate.Latitude += Convert.ToSingle(fields(2).Substring(2), CultureInfo.InvariantCulture) / 60.0F ' Conversion en degrés
                     ' Longitude has three degree digits: "01131.000" gives 11 + 31 / 60 = 11.5167.
-                    coordinate.Longitude = Convert.ToSingle(strCta(4).Substring(0, 3))
-                    coordinate.Longitude += Convert.ToSingle(strCta(4).Substring(3), CultureInfo.InvariantCulture) / 60.0F
+                    coordinate.Longitude = Convert.ToSingle(fields(4).Substring(0, 3))
+                    coordinate.Longitude += Convert.ToSingle(fields(4).Substring(3), CultureInfo.InvariantCulture) / 60.0F
                     ' South and west follow each value and make it negative.
-                    If strCta(3).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
-                    If strCta(5).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
-                ElseIf strCta(0).Equals(MESSAGE_RMC) Then
-                    coordinate.Latitude = Convert.ToSingle(strCta(3).Substring(0, 2))
-                    coordinate.Latitude += Convert.ToSingle(strCta(3).Substring(2), CultureInfo.InvariantCulture) / 60.0F ' Conversion en degrés
-                    coordinate.Longitude = Convert.ToSingle(strCta(5).Substring(0, 3))
-                    coordinate.Longitude += Convert.ToSingle(strCta(5).Substring(3), CultureInfo.InvariantCulture) / 60.0F
-                    If strCta(4).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
-                    If strCta(6).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
+                    If fields(3).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
+                    If fields(5).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
+                ElseIf fields(0).Equals(MESSAGE_RMC) Then
+                    coordinate.Latitude = Convert.ToSingle(fields(3).Substring(0, 2))
+                    coordinate.Latitude += Convert.ToSingle(fields(3).Substring(2), CultureInfo.InvariantCulture) / 60.0F ' Conversion en degrés
+                    coordinate.Longitude = Convert.ToSingle(fields(5).Substring(0, 3))
+                    coordinate.Longitude += Convert.ToSingle(fields(5).Substring(3), CultureInfo.InvariantCulture) / 60.0F
+                    If fields(4).Equals("S") Then coordinate.Latitude = -coordinate.Latitude
+                    If fields(6).Equals("W") Then coordinate.Longitude = -coordinate.Longitude
                 Else
                     ' Other sentence types are skipped without stopping the read.
                     Continue While
