@@ -18,7 +18,7 @@ Public Class BoxMap
             ' The extended style &H2000000 (WS_EX_COMPOSITED) makes Windows paint this control and
             ' its children into one off-screen buffer. This keeps the markers and the track trace
             ' from flickering when they redraw.
-            cp.ExStyle = cp.ExStyle Or CInt(&H2000000)
+            cp.ExStyle = cp.ExStyle Or &H2000000
             Return cp
         End Get
     End Property

@@ -133,8 +133,8 @@ Public Class Gps
         ''' from a stream are kept.
         ''' </summary>
         Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-            Me._longitude = CDbl(info.GetDouble("Longitude"))
-            Me._latitude = CDbl(info.GetDouble("Latitude"))
+            Me._longitude = info.GetDouble("Longitude")
+            Me._latitude = info.GetDouble("Latitude")
 
         End Sub
         Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
@@ -213,10 +213,10 @@ Public Class Gps
         ''' Keys must match those written in GetObjectData, and their read order does not matter.
         ''' </summary>
         Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
-            Me.North = CDbl(info.GetDouble("North"))
-            Me.South = CDbl(info.GetDouble("South"))
-            Me.East = CDbl(info.GetDouble("East"))
-            Me.West = CDbl(info.GetDouble("West"))
+            Me.North = info.GetDouble("North")
+            Me.South = info.GetDouble("South")
+            Me.East = info.GetDouble("East")
+            Me.West = info.GetDouble("West")
 
         End Sub
         ''' <summary>
