@@ -160,9 +160,7 @@ Public Class Gps
             f.Binder = New GeoCoordinateBinder
             Dim t As New GeoCoordinate
             Using reader As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim o = f.Deserialize(reader)
-
-                t = DirectCast(o, GeoCoordinate)
+                t = DirectCast(f.Deserialize(reader), GeoCoordinate)
             End Using
 
             Return t
@@ -247,16 +245,14 @@ Public Class Gps
         ''' </summary>
         Public ReadOnly Property WestEastDistance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.West, Me.North)
                 Return GetDistance(p1, p2)
             End Get
         End Property
         Public ReadOnly Property NorthSouthDistance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.East, Me.South)
                 Return GetDistance(p1, p2)
             End Get
@@ -266,8 +262,7 @@ Public Class Gps
         ''' </summary>
         Public ReadOnly Property Distance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.West, Me.South)
                 Return GetDistance(p1, p2)
             End Get

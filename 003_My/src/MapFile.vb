@@ -123,8 +123,7 @@ Partial Public Class MapFile
 
         ' The first argument is the East/West midpoint and the second is the North/South midpoint;
         ' West 1.40 and East 1.50 give 1.45.
-        Dim result As New GeoCoordinate((gpsBounds.East + gpsBounds.West) / 2, (gpsBounds.North + gpsBounds.South) / 2)
-        Return result
+        Return New GeoCoordinate((gpsBounds.East + gpsBounds.West) / 2, (gpsBounds.North + gpsBounds.South) / 2)
     End Function
 
     Public Sub New()
@@ -226,8 +225,7 @@ Partial Public Class MapFile
         Get
             ' Same midpoint formula as GetMapFileAverageCoordinates, so a loaded object and its
             ' file report the same center.
-            Dim result As New GeoCoordinate((Me._coordinatesBounds.East + Me._coordinatesBounds.West) / 2, (Me._coordinatesBounds.North + Me._coordinatesBounds.South) / 2)
-            Return result
+            Return New GeoCoordinate((Me._coordinatesBounds.East + Me._coordinatesBounds.West) / 2, (Me._coordinatesBounds.North + Me._coordinatesBounds.South) / 2)
         End Get
     End Property
 

@@ -18,8 +18,7 @@ Public Class NmeaFile
     Public ReadOnly Property CoordinatesBounds As Gps.GeoBounds
         Get
             ' Bounds are rebuilt from the whole list on every access.
-            Dim result As New Gps.GeoBounds(CoordinateList)
-            Return result
+            Return New Gps.GeoBounds(CoordinateList)
         End Get
     End Property
 
