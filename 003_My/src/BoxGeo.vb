@@ -318,10 +318,10 @@ Public Class BoxGeo
     Private Sub OnArrowKey(ByVal keyData As System.Windows.Forms.Keys)
         ' The high bit of GetKeyState marks a held key. The keyData term counts the key that
         ' triggered the call.
-        Dim left As Boolean = (GetKeyState(&H25) And &H8000) <> 0 Or keyData = Keys.Left
-        Dim right As Boolean = (GetKeyState(&H27) And &H8000) <> 0 Or keyData = Keys.Right
-        Dim up As Boolean = (GetKeyState(&H26) And &H8000) <> 0 Or keyData = Keys.Up
-        Dim down As Boolean = (GetKeyState(&H28) And &H8000) <> 0 Or keyData = Keys.Down
+        Dim left As Boolean = (GetKeyState(Keys.Left) And &H8000) <> 0 Or keyData = Keys.Left
+        Dim right As Boolean = (GetKeyState(Keys.Right) And &H8000) <> 0 Or keyData = Keys.Right
+        Dim up As Boolean = (GetKeyState(Keys.Up) And &H8000) <> 0 Or keyData = Keys.Up
+        Dim down As Boolean = (GetKeyState(Keys.Down) And &H8000) <> 0 Or keyData = Keys.Down
 
         If up Or down Or left Or right Then
             ' Opposite arrows held together cancel each other.

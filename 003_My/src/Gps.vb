@@ -296,7 +296,7 @@ Public Class Gps
             bounds.South = Math.Max(Me.South - (RadiansToDegrees(Math.Sin(south / earthRadius))), -90)
 
             'calculate the new east/west bounds, limiting to the valid geo coords
-            parallelRadius = Math.Min(Math.Cos(DegreesToRadians(bounds.North)), Math.Cos(DegreesToRadians(bounds.South))) * 6378137
+            parallelRadius = Math.Min(Math.Cos(DegreesToRadians(bounds.North)), Math.Cos(DegreesToRadians(bounds.South))) * earthRadius
             ' East and west use the parallel at the edge farthest from the equator, where a meter
             ' spans the most degrees. At 60 degrees that radius is 3,189,068 m, so 1000 m adds
             ' about 0.018 degrees.

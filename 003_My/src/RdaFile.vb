@@ -102,10 +102,10 @@ Public Class RdaFile
     ''' With no match or several matches, it returns an empty string.
     ''' </summary>
     Private Shared Function GetMapFilePath(ByVal mapName As String) As String
-        Dim files As String() = System.IO.Directory.GetFiles(GlobalDefinition.MAP_PATH, mapName + ".map", IO.SearchOption.AllDirectories)
+        Dim files As String() = System.IO.Directory.GetFiles(GlobalDefinition.MAP_PATH, mapName + MapFile.FileExtension, IO.SearchOption.AllDirectories)
 
         If (files.Count = 1) Then
-            Return files(0).Replace(GlobalDefinition.MAP_PATH + IO.Path.DirectorySeparatorChar, String.Empty).Replace(".map", String.Empty)
+            Return files(0).Replace(GlobalDefinition.MAP_PATH + IO.Path.DirectorySeparatorChar, String.Empty).Replace(MapFile.FileExtension, String.Empty)
         Else
             Return String.Empty
         End If

@@ -121,7 +121,7 @@ Public Class YzfFile
                 Try
                     ' BinaryWriter.Write(String) writes a length-prefixed string, unlike the
                     ' null-terminated version string read above.
-                    ra1Writer.Write("RA1")
+                    ra1Writer.Write(Ra1File.FileId)
                     ra1Writer.Write(CurrentVersion)
 
                     ra1Writer.Write(MotionList.Count)
@@ -147,7 +147,7 @@ Public Class YzfFile
                     ' The trailing fields follow the same order as RmzFile.Save: map path, chrono
                     ' type, video path, video offset, then the new-flag, set to True here.
                     ra1Writer.Write(String.Empty)
-                    ra1Writer.Write(CByte(0))
+                    ra1Writer.Write(CByte(ChronoType.None))
                     ra1Writer.Write(String.Empty)
                     ra1Writer.Write(CDbl(0))
                     ra1Writer.Write(True)
