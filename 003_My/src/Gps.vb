@@ -33,8 +33,8 @@ Public Class Gps
         c *= c
         ' This is the haversine formula on a sphere of radius 6371007.2 m. Two points one degree
         ' of latitude apart give about 111,195 m.
-        Dim num6 As Double = a + ((Cos(GPS.DegreesToRadians(CoordinateA.Latitude)) * Cos(GPS.DegreesToRadians(CoordinateB.Latitude))) * c)
-        Dim dAngle As Double = 2 * Asin(Sqrt(num6))
+        Dim haversine As Double = a + ((Cos(GPS.DegreesToRadians(CoordinateA.Latitude)) * Cos(GPS.DegreesToRadians(CoordinateB.Latitude))) * c)
+        Dim dAngle As Double = 2 * Asin(Sqrt(haversine))
         Return dAngle * 6371007.2
     End Function
     Public Shared Function GetAngleB(ByVal CoordinateA As GeoCoordinate, ByVal CoordinateB As GeoCoordinate, ByVal CoordinateC As GeoCoordinate) As Double
@@ -59,10 +59,10 @@ Public Class Gps
         Return RadiansToDegrees(Math.Acos(cos) + GPS.DegreesToRadians(Latitude))
     End Function
     Public Function GetLongitudeDistance(ByVal Coordinate As System.Drawing.PointF, ByVal Lng As Double) As Double
-        Dim lat1 As Double = GPS.DegreesToRadians(Coordinate.X)
+        Dim lon1 As Double = GPS.DegreesToRadians(Coordinate.X)
         Dim lat2 As Double = GPS.DegreesToRadians(Coordinate.Y)
         Dim lon2 As Double = GPS.DegreesToRadians(Lng)
-        Dim val As Double = ((Math.Sin(lat2) * Math.Sin(lat2)) + ((Math.Cos(lat2) * Math.Cos(lat2)) * Math.Cos(lon2 - lat1)))
+        Dim val As Double = ((Math.Sin(lat2) * Math.Sin(lat2)) + ((Math.Cos(lat2) * Math.Cos(lat2)) * Math.Cos(lon2 - lon1)))
         'Math.Acos requires that -1<=d<=1 
         ' but in some rare cases when the points are very close together, d is not within this range. 
         'If not corrected, the result would be indeterminate. 
@@ -132,9 +132,9 @@ Public Class Gps
         ''' Fields are set directly, bypassing the setters' clamping, so out-of-range values read
         ''' from a stream are kept.
         ''' </summary>
-        Public Sub New(ByVal info As SerializationInfo, ByVal [text] As StreamingContext)
-            Me._longitude = CDbl(info.GetDouble("Longitude"))
-            Me._latitude = CDbl(info.GetDouble("Latitude"))
+        Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            Me._longitude = info.GetDouble("Longitude")
+            Me._latitude = info.GetDouble("Latitude")
 
         End Sub
         Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
@@ -160,9 +160,7 @@ Public Class Gps
             f.Binder = New GeoCoordinateBinder
             Dim t As New GeoCoordinate
             Using reader As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-                Dim o = f.Deserialize(reader)
-
-                t = DirectCast(o, GeoCoordinate)
+                t = DirectCast(f.Deserialize(reader), GeoCoordinate)
             End Using
 
             Return t
@@ -212,11 +210,11 @@ Public Class Gps
         ''' <summary>
         ''' Keys must match those written in GetObjectData, and their read order does not matter.
         ''' </summary>
-        Public Sub New(ByVal info As SerializationInfo, ByVal [text] As StreamingContext)
-            Me.North = CDbl(info.GetDouble("North"))
-            Me.South = CDbl(info.GetDouble("South"))
-            Me.East = CDbl(info.GetDouble("East"))
-            Me.West = CDbl(info.GetDouble("West"))
+        Public Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
+            Me.North = info.GetDouble("North")
+            Me.South = info.GetDouble("South")
+            Me.East = info.GetDouble("East")
+            Me.West = info.GetDouble("West")
 
         End Sub
         ''' <summary>
@@ -245,18 +243,16 @@ Public Class Gps
         ''' This is measured along the north edge, so it equals the south edge's length only when
         ''' North and South lie equally far from the equator.
         ''' </summary>
-        Public ReadOnly Property WestEastlDistance() As Double
+        Public ReadOnly Property WestEastDistance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.West, Me.North)
                 Return GetDistance(p1, p2)
             End Get
         End Property
         Public ReadOnly Property NorthSouthDistance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.East, Me.South)
                 Return GetDistance(p1, p2)
             End Get
@@ -266,8 +262,7 @@ Public Class Gps
         ''' </summary>
         Public ReadOnly Property Distance() As Double
             Get
-                Dim p As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
-                Dim p1 As GeoCoordinate = p
+                Dim p1 As GeoCoordinate = New GeoCoordinate(Me.East, Me.North)
                 Dim p2 As GeoCoordinate = New GeoCoordinate(Me.West, Me.South)
                 Return GetDistance(p1, p2)
             End Get
@@ -301,7 +296,7 @@ Public Class Gps
             bounds.South = Math.Max(Me.South - (RadiansToDegrees(Math.Sin(south / earthRadius))), -90)
 
             'calculate the new east/west bounds, limiting to the valid geo coords
-            parallelRadius = Math.Min(Math.Cos(DegreesToRadians(bounds.North)), Math.Cos(DegreesToRadians(bounds.South))) * 6378137
+            parallelRadius = Math.Min(Math.Cos(DegreesToRadians(bounds.North)), Math.Cos(DegreesToRadians(bounds.South))) * earthRadius
             ' East and west use the parallel at the edge farthest from the equator, where a meter
             ' spans the most degrees. At 60 degrees that radius is 3,189,068 m, so 1000 m adds
             ' about 0.018 degrees.
