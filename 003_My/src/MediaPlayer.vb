@@ -119,7 +119,7 @@ Public Class MediaPlayer
 
         Select Case e.KeyCode
             Case Keys.Space
-                TooglePause()
+                TogglePause()
         End Select
     End Sub
 
@@ -503,7 +503,7 @@ Public Class MediaPlayer
         AxWindowsMediaPlayer1.URL = String.Empty
     End Sub
 
-    Public Sub TooglePause()
+    Public Sub TogglePause()
         If AxWindowsMediaPlayer1.playState = WMPPlayState.wmppsPlaying Then
             AxWindowsMediaPlayer1.Ctlcontrols.pause()
         ElseIf AxWindowsMediaPlayer1.playState = WMPPlayState.wmppsPaused OrElse AxWindowsMediaPlayer1.playState = WMPPlayState.wmppsStopped Then
@@ -586,7 +586,7 @@ Public Class MediaPlayer
 
     ''' <summary>
     ''' Every command key is turned into a KeyDown on this panel and reported as handled, whatever
-    ''' the base class returns. This is how Space reaches TooglePause.
+    ''' the base class returns. This is how Space reaches TogglePause.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
 

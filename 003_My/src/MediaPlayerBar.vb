@@ -93,10 +93,10 @@ Public Class MediaPlayerBar
 
             Select Case _player.MediaState
                 Case MediaState.Playing
-                    _player.TooglePause()
+                    _player.TogglePause()
 
                 Case MediaState.Paused
-                    _player.TooglePause()
+                    _player.TogglePause()
 
                 Case MediaState.Stopped
                     _player.Play()

@@ -479,9 +479,9 @@ Public Class PanelVideoPerf
 
         Select Case MediaPlayer1.MediaState
             Case MediaState.Playing
-                MediaPlayer1.TooglePause()
+                MediaPlayer1.TogglePause()
             Case MediaState.Paused
-                MediaPlayer1.TooglePause()
+                MediaPlayer1.TogglePause()
             Case MediaState.Stopped
                 MediaPlayer1.Play()
         End Select
