@@ -530,8 +530,8 @@ Public Class PanelVideoPerf
 
 #Region "View Menu handler"
 
-    Private Sub ToolStripMenuItemFullccreen_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemViewFullscreen.Click
-        ToogleFullScreen()
+    Private Sub ToolStripMenuItemFullscreen_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemViewFullscreen.Click
+        ToggleFullScreen()
     End Sub
 
 #End Region
@@ -649,7 +649,7 @@ Public Class PanelVideoPerf
     End Sub
 
     Private Sub MediaPlayer1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        ToogleFullScreen()
+        ToggleFullScreen()
     End Sub
 
     Private Sub MediaPlayer1_MediaPlaying(ByVal sender As Object)
@@ -703,10 +703,10 @@ Public Class PanelVideoPerf
     Private Sub MediaPlayer1_KeyDown(sender As Object, e As KeyEventArgs)
         Select Case e.KeyCode
             Case Keys.F
-                ToogleFullScreen()
+                ToggleFullScreen()
             Case Keys.Escape
                 ' Escape only leaves fullscreen, never enters it.
-                If _fullScreen Then ToogleFullScreen()
+                If _fullScreen Then ToggleFullScreen()
         End Select
     End Sub
 
@@ -1070,7 +1070,7 @@ Public Class PanelVideoPerf
 
     End Sub
 
-    Private Sub ToogleFullScreen()
+    Private Sub ToggleFullScreen()
 
         ' Fullscreen is available only while a video is loaded, because the menu item is enabled
         ' only then.
