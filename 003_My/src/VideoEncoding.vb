@@ -23,7 +23,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
 
     Private TransparentGaugeBackground As Boolean ' indique si fond des jauges transparent
     Private InputFilePath As String ' fichier d'entrée
-    Private IntputFileResolution As Size ' résolution du fichier d'entrée
+    Private InputFileResolution As Size ' résolution du fichier d'entrée
     Private SynchroVideo As TimeSpan ' décalage vidéo en milliseconde
     Private DataAcqList As New List(Of DataAcq) ' liste des points acquis
     Private GaugeList As List(Of Gauge) ' liste des jauges
@@ -50,8 +50,8 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
                      ByVal EndPos As TimeSpan, _
                      ByVal LogoVideo As Bitmap, _
                      ByVal SynchroVideo As TimeSpan, _
-                     ByVal IntputFilePath As String, _
-                     ByVal IntputFileResolution As Size, _
+                     ByVal InputFilePath As String, _
+                     ByVal InputFileResolution As Size, _
                      ByVal dataAcqList As List(Of DataAcq), _
                      ByVal GaugeList As List(Of Gauge) _
                      )
@@ -65,8 +65,8 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
             Context = System.Threading.SynchronizationContext.Current
 
             ' paramètres de l'encodage
-            Me.InputFilePath = IntputFilePath
-            Me.IntputFileResolution = IntputFileResolution
+            Me.InputFilePath = InputFilePath
+            Me.InputFileResolution = InputFileResolution
             Me.OutputFilePath = OutputFilePath
             Me.Zoom = Zoom
             Me.StartPos = StartPos
@@ -80,7 +80,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
             If LogoVideo IsNot Nothing Then
 
                 ' taille final du logo en fonction des dimensions de la vidéo
-                Dim min As Integer = Math.Min(IntputFileResolution.Width, IntputFileResolution.Height) ' taille angle minimale de la vidéo
+                Dim min As Integer = Math.Min(InputFileResolution.Width, InputFileResolution.Height) ' taille angle minimale de la vidéo
                 Dim zoomLogo As Single = (min * OVERLAY_LOGO_SIZE_RATIO) / CSng(LogoVideo.Width) ' facteur de zoom pour dimensionner le logo
                 Dim border As Single = min * OVERLAY_LOGO_BORDER_RATIO ' taille marge externe en pixel du logo
 
@@ -89,7 +89,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
                 Me.LogoVideoRect.Height = LogoVideo.Height * zoomLogo
 
                 ' position du logo
-                Me.LogoVideoRect.X = Me.IntputFileResolution.Width - LogoVideoRect.Width - border
+                Me.LogoVideoRect.X = Me.InputFileResolution.Width - LogoVideoRect.Width - border
                 Me.LogoVideoRect.Y = border
 
                 ' redimensionne le logo
@@ -166,7 +166,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
                         Continue For
                 End Select
 
-                g.DisplayBounds = New Rectangle(Point.Empty, IntputFileResolution)
+                g.DisplayBounds = New Rectangle(Point.Empty, InputFileResolution)
                 g.Scale = srcGauge.Scale
                 g.LocationRatio = srcGauge.LocationRatio
 
