@@ -88,7 +88,7 @@ Public Class DialogHorizon
     ''' </summary>
     ''' <param name="sender">Envoyeur de l'événement</param>
     ''' <param name="e">Descripteur de l'événement</param>
-    Private Sub DialogDeviceManagement_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub DialogHorizon_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.Escape Then
             DialogResult = System.Windows.Forms.DialogResult.Cancel
             Close()

@@ -7,7 +7,7 @@ Public Class DialogOverlayPicture
 
    End Sub
 
-   Private Sub DialogDeviceManagement_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+   Private Sub DialogOverlayPicture_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
       ' KeyPreview is set, so Escape reaches the form from any focused control.
       If (e.KeyCode = Keys.Escape) Then
          Me.DialogResult = Windows.Forms.DialogResult.Cancel

@@ -303,7 +303,7 @@ Public Class FormTransparent
     End If
   End Sub
 
-  Private Sub _timerHide_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timerRestore.Tick
+  Private Sub _timerRestore_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timerRestore.Tick
     _timerRestore.Stop()
 
     Me.Visible = _visibleRestore
