@@ -114,21 +114,21 @@ Public Class GaugeAccel2d : Inherits Gauge
 
             Dim pointList As New List(Of PointF)
             ' Round caps and joins let consecutive segments merge smoothly.
-            Dim penGreen As New Pen(Color.Red, markerRadius * 1.5)
-            penGreen.StartCap = Drawing2D.LineCap.Round
-            penGreen.EndCap = Drawing2D.LineCap.Round
-            penGreen.LineJoin = Drawing2D.LineJoin.Round
+            Dim penRed As New Pen(Color.Red, markerRadius * 1.5)
+            penRed.StartCap = Drawing2D.LineCap.Round
+            penRed.EndCap = Drawing2D.LineCap.Round
+            penRed.LineJoin = Drawing2D.LineJoin.Round
             Dim lastPoint As New PointF(Width * 0.5F + _accelBackground.Width * 0.47F * _accelList(0).AccelY, Height * 0.5F - _accelBackground.Height * 0.47F * _accelList(0).AccelX)
             For i = 1 To _accelList.Count - 1
                 ' Alpha grows with age order, e.g. with 24 samples from 1 for the oldest to 30 for
                 ' the newest.
-                penGreen.Color = Color.FromArgb(MARKER_LIST_ALPHA_COLOR * i \ _accelList.Count, Color.Red)
+                penRed.Color = Color.FromArgb(MARKER_LIST_ALPHA_COLOR * i \ _accelList.Count, Color.Red)
 
                 Dim currentPoint As New PointF(Width * 0.5F + _accelBackground.Width * 0.47F * _accelList(i).AccelY, Height * 0.5F - _accelBackground.Height * 0.47F * _accelList(i).AccelX)
-                e.Graphics.DrawLine(penGreen, lastPoint, currentPoint)
+                e.Graphics.DrawLine(penRed, lastPoint, currentPoint)
                 lastPoint = currentPoint
             Next
-            penGreen.Dispose()
+            penRed.Dispose()
 
         End If
         brushOutline.Dispose()

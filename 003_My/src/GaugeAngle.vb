@@ -159,9 +159,9 @@ Public Class GaugeAngle
         Dim curvePen As Pen = New Pen(centerColor)
         curvePen.StartCap = Drawing2D.LineCap.Round
         curvePen.EndCap = Drawing2D.LineCap.Round
-        Dim pen2 As Pen = New Pen(outlineBrush)
-        pen2.StartCap = Drawing2D.LineCap.Round
-        pen2.EndCap = Drawing2D.LineCap.Round
+        Dim outlinePen As Pen = New Pen(outlineBrush)
+        outlinePen.StartCap = Drawing2D.LineCap.Round
+        outlinePen.EndCap = Drawing2D.LineCap.Round
 
         ' Both needle segments radiate from (0.5 × width, 0.78 × height), with radii as fractions
         ' of the height. 0° points straight up and positive angles lean right.
@@ -181,10 +181,10 @@ Public Class GaugeAngle
         p2.X = (Me.Width * ANGLE_IMAGE_X_COEF) + Math.Sin(_angle * Math.PI / 180) * (Me.Height * locOut1Coef)
         p2.Y = (Me.Height * locHeightCoef) - Math.Cos(_angle * Math.PI / 180) * (Me.Height * locOut1Coef)
         ' 2nd shadow
-        pen2.Width = curveWidth * 1.5
+        outlinePen.Width = curveWidth * 1.5
         ' The outline pen is 1.5 times wider and drawn first, so the coloured line on top keeps a
         ' dark border.
-        g.DrawLine(pen2, p1, p2)
+        g.DrawLine(outlinePen, p1, p2)
         ' Paint on top
         curvePen.Width = curveWidth
         g.DrawLine(curvePen, p1, p2)
@@ -196,8 +196,8 @@ Public Class GaugeAngle
         p2.X = (Me.Width * ANGLE_IMAGE_X_COEF) + Math.Sin(_angle * Math.PI / 180) * (Me.Height * locOut2Coef)
         p2.Y = (Me.Height * locHeightCoef) - Math.Cos(_angle * Math.PI / 180) * (Me.Height * locOut2Coef)
         ' 2nd shadow
-        pen2.Width = curveBorderWidth * 1.5
-        g.DrawLine(pen2, p1, p2)
+        outlinePen.Width = curveBorderWidth * 1.5
+        g.DrawLine(outlinePen, p1, p2)
         ' Paint on top
         curvePen.Width = curveBorderWidth
         g.DrawLine(curvePen, p1, p2)
@@ -212,7 +212,7 @@ Public Class GaugeAngle
         fontRight.Dispose()
         fontCenter.Dispose()
         curvePen.Dispose()
-        pen2.Dispose()
+        outlinePen.Dispose()
     End Sub
 
     '
