@@ -800,7 +800,7 @@ Public Class PanelVideoPerf
         Static lowPassFilterV As New FilterLowPass()
         Static lowPassFilterH As New FilterLowPass()
 
-        Static direction As Integer = 1 ' after playing or stoping media, the filter is being reinitialized (1=init, 0=idle, 2=incremental)
+        Static filterCoef As Integer = 1 ' after playing or stoping media, the filter is being reinitialized (1=init, 0=idle, 2=incremental)
 
         ' Position in the motion log, in ms, is the video time minus the sync offset, clamped at
         ' 0. For example, video at 12.5 s with an offset of 2.0 s gives 10500; with an offset of
@@ -823,7 +823,7 @@ Public Class PanelVideoPerf
         ' reinitialise.
         If timestamp < _previousGaugeUpdateTimeStamp Then
             lastFoundSampleIndex = 0   ' retour arriere -> on remet la recherche depuis le début
-            direction = 1
+            filterCoef = 1
         End If
         _previousGaugeUpdateTimeStamp = timestamp
 
@@ -837,25 +837,25 @@ Public Class PanelVideoPerf
                 If lastFoundSampleIndex >= SelectedMotionFile.DataAcqList.Count - 1 Then Exit While
                 lastFoundSampleIndex += 1
                 ' A reinitialise request from a backward seek is kept for this tick.
-                If direction <> 1 Then direction = 2
+                If filterCoef <> 1 Then filterCoef = 2
             End While
 
             ' Valeurs pour les jauges
-            accel = lowPassFilterAccel.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Accel, direction)
-            accelY = lowPassFilterAccelY.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).AccelY, direction)
+            accel = lowPassFilterAccel.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Accel, filterCoef)
+            accelY = lowPassFilterAccelY.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).AccelY, filterCoef)
 
-            speed = lowPassFilterSpeed.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Speed, direction)
+            speed = lowPassFilterSpeed.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Speed, filterCoef)
 
-            coordinate.Latitude = lowPassFilterV.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Latitude, direction)
-            coordinate.Longitude = lowPassFilterH.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Longitude, direction)
+            coordinate.Latitude = lowPassFilterV.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Latitude, filterCoef)
+            coordinate.Longitude = lowPassFilterH.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Longitude, filterCoef)
 
-            angle = lowPassFilterA.Update(If(SelectedMotionFile.IsAngleValid, SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Angle, 0), direction)
+            angle = lowPassFilterA.Update(If(SelectedMotionFile.IsAngleValid, SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Angle, 0), filterCoef)
 
         End If
 
         ' After the first update following a reset, later ticks pass 2, so the filters
         ' reinitialise only once per seek or stop.
-        direction = 2
+        filterCoef = 2
 
         ' Horizon
         _dialogHorizon.Angle = angle
