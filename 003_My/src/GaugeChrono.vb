@@ -205,24 +205,24 @@ Public Class GaugeChrono
         fmtLeft.Alignment = StringAlignment.Far
         ' Labels are right-aligned to end at maxWidth + 0.15 × height. The rows are centred at 30%
         ' and 70% of the height.
-        Dim locText1 As PointF = New PointF(maxWidth + (Me.Height * 0.15), Me.Height * 0.3)
-        e.Graphics.DrawOutlinedString(_currentLapText, fontUnit, Brushes.White, outlineBrush, locText1, fmtLeft)
-        Dim locText3 As PointF = New PointF(maxWidth + (Me.Height * 0.15), Me.Height * 0.7)
-        e.Graphics.DrawOutlinedString(_bestLapText, fontUnit, Brushes.Red, outlineBrush, locText3, fmtLeft)
+        Dim locCurrentText As PointF = New PointF(maxWidth + (Me.Height * 0.15), Me.Height * 0.3)
+        e.Graphics.DrawOutlinedString(_currentLapText, fontUnit, Brushes.White, outlineBrush, locCurrentText, fmtLeft)
+        Dim locBestText As PointF = New PointF(maxWidth + (Me.Height * 0.15), Me.Height * 0.7)
+        e.Graphics.DrawOutlinedString(_bestLapText, fontUnit, Brushes.Red, outlineBrush, locBestText, fmtLeft)
 
         fmtLeft.Alignment = StringAlignment.Far
         ' Right-aligned so that one-digit and two-digit lap numbers end at the same x.
-        Dim loc1 As PointF = New PointF(maxWidth + (Me.Height * 0.64), Me.Height * 0.3)
-        e.Graphics.DrawOutlinedString(_currentLapNumber, fontUnit, Brushes.White, outlineBrush, loc1, fmtLeft)
-        Dim loc3 As PointF = New PointF(maxWidth + (Me.Height * 0.64), Me.Height * 0.7)
-        e.Graphics.DrawOutlinedString(_bestLapNumber, fontUnit, Brushes.Red, outlineBrush, loc3, fmtLeft)
+        Dim locCurrentNumber As PointF = New PointF(maxWidth + (Me.Height * 0.64), Me.Height * 0.3)
+        e.Graphics.DrawOutlinedString(_currentLapNumber, fontUnit, Brushes.White, outlineBrush, locCurrentNumber, fmtLeft)
+        Dim locBestNumber As PointF = New PointF(maxWidth + (Me.Height * 0.64), Me.Height * 0.7)
+        e.Graphics.DrawOutlinedString(_bestLapNumber, fontUnit, Brushes.Red, outlineBrush, locBestNumber, fmtLeft)
 
         fmtLeft.Alignment = StringAlignment.Near
         ' Times are left-aligned just after the numbers.
-        Dim locText2 As PointF = New PointF(maxWidth + (Me.Height * 0.88), Me.Height * 0.3)
-        e.Graphics.DrawOutlinedString(_currentLapTime, fontUnit, Brushes.White, outlineBrush, locText2, fmtLeft)
-        Dim locText4 As PointF = New PointF(maxWidth + (Me.Height * 0.88), Me.Height * 0.7)
-        e.Graphics.DrawOutlinedString(_bestLapTime, fontUnit, Brushes.Red, outlineBrush, locText4, fmtLeft)
+        Dim locCurrentTime As PointF = New PointF(maxWidth + (Me.Height * 0.88), Me.Height * 0.3)
+        e.Graphics.DrawOutlinedString(_currentLapTime, fontUnit, Brushes.White, outlineBrush, locCurrentTime, fmtLeft)
+        Dim locBestTime As PointF = New PointF(maxWidth + (Me.Height * 0.88), Me.Height * 0.7)
+        e.Graphics.DrawOutlinedString(_bestLapTime, fontUnit, Brushes.Red, outlineBrush, locBestTime, fmtLeft)
 
         ' Release what this paint made
         fmtLeft.Dispose()
