@@ -208,7 +208,7 @@ Public Class PanelVideoPerf
                     GaugeManagement(value)
 
                     ' "*" is the value OnSave writes when no map is chosen.
-                    If Not value.MapPath.Equals("*") Then
+                    If Not value.MapPath.Equals(GlobalDefinition.NONE_MAP_ID) Then
 
                         Dim path As String = MapFile.MakeFullMapFilePath(GlobalDefinition.MAP_PATH, value.MapPath)
                         If File.Exists(path) Then
@@ -322,7 +322,7 @@ Public Class PanelVideoPerf
                     Case ChronoType.GPS
                         ' The GPS lap calculation uses the map's start and finish markers, the
                         ' logged samples and the track width.
-                        results = ChronoGpsCalculation.GetResults(Me.SelectedMapFile.MarkerGpsList, Me.SelectedMotionFile.DataAcqList, Me.SelectedMapFile.TrackWidth, 3)
+                        results = ChronoGpsCalculation.GetResults(Me.SelectedMapFile.MarkerGpsList, Me.SelectedMotionFile.DataAcqList, Me.SelectedMapFile.TrackWidth, GlobalDefinition.GPS_PRECISION)
                     Case ChronoType.Magnetic
                         results = ChronoMagneticCalculation.GetResults(Me.SelectedMapFile.MarkerMagneticCount, Me.SelectedMapFile.MarkerMagneticStartIndex, Me.SelectedMotionFile.MagneticChronoList)
                 End Select
@@ -983,7 +983,7 @@ Public Class PanelVideoPerf
 
             ' Copies the current toolbar choices into the file before writing. FileModified
             ' compares the same four fields, so the two lists must change together.
-            Me.SelectedMotionFile.MapPath = If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), "*")
+            Me.SelectedMotionFile.MapPath = If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID)
             Me.SelectedMotionFile.ChronoType = ToolStripButtonChronoType1.SelectedChronoType
             Me.SelectedMotionFile.VideoPath = ToolStripButtonVideoFile1.SelectedFile
             Me.SelectedMotionFile.VideoOffset = Me.SynchroVideo1.value
@@ -1213,7 +1213,7 @@ Public Class PanelVideoPerf
             If Not File.Exists(Me.SelectedMotionFile.Path) Then Return True
 
             ' Get modifications status
-            result = result Or Not Me.SelectedMotionFile.MapPath.Equals(If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), "*"))
+            result = result Or Not Me.SelectedMotionFile.MapPath.Equals(If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID))
             result = result Or Not Me.SelectedMotionFile.ChronoType = ToolStripButtonChronoType1.SelectedChronoType
             result = result Or Not Me.SelectedMotionFile.VideoPath = ToolStripButtonVideoFile1.SelectedFile
             result = result Or Not Me.SelectedMotionFile.VideoOffset = Me.SynchroVideo1.value

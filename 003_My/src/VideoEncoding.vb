@@ -209,7 +209,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
             If FFmpeg Is Nothing Then Exit Try
 
             ' supprime le fichier si annulation - message indiquant que c'est un échec ??
-            If CInt(e.Result) <> 0 Then
+            If CInt(e.Result) <> EncodageResult.Succeeded Then
                 If IO.File.Exists(OutputFilePath) Then IO.File.Delete(OutputFilePath)
             End If
         Catch ex As Exception
