@@ -753,7 +753,7 @@ Public Class PanelVideoPerf
             ' lapNumber stays -1 when there are no results or the position is before the first lap
             ' start. Only the video time is shown then.
             If lapNumber > 0 Then
-                textToShow &= vbCrLf & ResourceManager.GetText("chrono", "column_lap_name") & " " & CInt(Min(lapNumber, 99)).ToString & "  " & (New DateTime(chronoTimeSpan.Ticks).ToString("mm:ss.fff"))
+                textToShow &= vbCrLf & ResourceManager.GetText("chrono", "column_lap_name") & " " & Min(lapNumber, 99).ToString & "  " & (New DateTime(chronoTimeSpan.Ticks).ToString("mm:ss.fff"))
             End If
 
             MediaPlayer1.VideoTrackToolTipText = textToShow
