@@ -104,8 +104,7 @@ Public Class Gauge
                 value = New Point(value.X, _displayBounds.Height - controlHalfSpace - MyBase.Height)
             End If
 
-            Dim absLocation As New Point(value.X + _displayBounds.Left, value.Y + _displayBounds.Top)
-            MyBase.Location = absLocation
+            MyBase.Location = New Point(value.X + _displayBounds.Left, value.Y + _displayBounds.Top)
 
         End Set
     End Property
@@ -282,9 +281,7 @@ Public Class Gauge
     Private Sub UpdateSize()
 
         ' E.g. 136×170 at scale 1.0 and DisplayScale 0.83 gives about 113×142.
-        Dim boxSizeAbs As Size = New Size(_controlSize.Width * _controlScale * DisplayScale, _controlSize.Height * _controlScale * DisplayScale)
-
-        MyBase.Size = boxSizeAbs
+        MyBase.Size = New Size(_controlSize.Width * _controlScale * DisplayScale, _controlSize.Height * _controlScale * DisplayScale)
 
         ' Re-placed after resizing so the centre stays at the stored ratio.
         UpdateLocation()

@@ -569,8 +569,7 @@ Public Class MediaPlayer
                 End If
 
                 ' Integer division, so the overhang of 2 lands as -1 on each side.
-                Dim position As Point = New Point((Me.Width - bounds.Width) \ 2, (Me.Height - bounds.Height) \ 2)
-                bounds.Location = position
+                bounds.Location = New Point((Me.Width - bounds.Width) \ 2, (Me.Height - bounds.Height) \ 2)
             End If
 
         Catch ex As Exception

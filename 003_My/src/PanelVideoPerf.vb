@@ -592,8 +592,7 @@ Public Class PanelVideoPerf
         If Me.SelectedMotionFile.Path.PathEquals(path) Then
 
             Try
-                Dim ra1File As New Ra1File(path)
-                Me.SelectedMotionFile.Equals(ra1File)
+                Me.SelectedMotionFile.Equals(New Ra1File(path))
             Catch ex As Exception
             End Try
 

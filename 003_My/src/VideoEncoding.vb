@@ -299,8 +299,7 @@ Public Class VideoEncoding ' Gestion de l'encodage des fichiers vidéos externes
     Private Function ReplaceColor(img As Bitmap, oldColor As Color, newcolor As Color) As Bitmap
         Dim changed As Boolean = False
 
-        Dim bmp As Bitmap = img
-        Dim lockBmp As BitmapData = bmp.LockBits(New Rectangle(0, 0, img.Width, img.Height), ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb)
+        Dim lockBmp As BitmapData = img.LockBits(New Rectangle(0, 0, img.Width, img.Height), ImageLockMode.ReadWrite, PixelFormat.Format32bppArgb)
         Dim startInfo As IntPtr = lockBmp.Scan0
         Dim len As Integer = Math.Abs(lockBmp.Stride) * img.Height
         Dim bytes(len - 1) As Byte
