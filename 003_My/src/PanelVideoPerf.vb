@@ -208,7 +208,7 @@ Public Class PanelVideoPerf
                     GaugeManagement(value)
 
                     ' "*" is the value OnSave writes when no map is chosen.
-                    If Not value.MapPath.Equals("*") Then
+                    If Not value.MapPath.Equals(GlobalDefinition.NONE_MAP_ID) Then
 
                         Dim path As String = MapFile.MakeFullMapFilePath(GlobalDefinition.MAP_PATH, value.MapPath)
                         If File.Exists(path) Then
@@ -322,7 +322,7 @@ Public Class PanelVideoPerf
                     Case ChronoType.GPS
                         ' The GPS lap calculation uses the map's start and finish markers, the
                         ' logged samples and the track width.
-                        results = ChronoGpsCalculation.GetResults(Me.SelectedMapFile.MarkerGpsList, Me.SelectedMotionFile.DataAcqList, Me.SelectedMapFile.TrackWidth, 3)
+                        results = ChronoGpsCalculation.GetResults(Me.SelectedMapFile.MarkerGpsList, Me.SelectedMotionFile.DataAcqList, Me.SelectedMapFile.TrackWidth, GlobalDefinition.GPS_PRECISION)
                     Case ChronoType.Magnetic
                         results = ChronoMagneticCalculation.GetResults(Me.SelectedMapFile.MarkerMagneticCount, Me.SelectedMapFile.MarkerMagneticStartIndex, Me.SelectedMotionFile.MagneticChronoList)
                 End Select
@@ -479,9 +479,9 @@ Public Class PanelVideoPerf
 
         Select Case MediaPlayer1.MediaState
             Case MediaState.Playing
-                MediaPlayer1.TooglePause()
+                MediaPlayer1.TogglePause()
             Case MediaState.Paused
-                MediaPlayer1.TooglePause()
+                MediaPlayer1.TogglePause()
             Case MediaState.Stopped
                 MediaPlayer1.Play()
         End Select
@@ -530,8 +530,8 @@ Public Class PanelVideoPerf
 
 #Region "View Menu handler"
 
-    Private Sub ToolStripMenuItemFullccreen_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemViewFullscreen.Click
-        ToogleFullScreen()
+    Private Sub ToolStripMenuItemFullscreen_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripMenuItemViewFullscreen.Click
+        ToggleFullScreen()
     End Sub
 
 #End Region
@@ -592,8 +592,7 @@ Public Class PanelVideoPerf
         If Me.SelectedMotionFile.Path.PathEquals(path) Then
 
             Try
-                Dim ra1File As New Ra1File(path)
-                Me.SelectedMotionFile.Equals(ra1File)
+                Me.SelectedMotionFile.Equals(New Ra1File(path))
             Catch ex As Exception
             End Try
 
@@ -649,7 +648,7 @@ Public Class PanelVideoPerf
     End Sub
 
     Private Sub MediaPlayer1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
-        ToogleFullScreen()
+        ToggleFullScreen()
     End Sub
 
     Private Sub MediaPlayer1_MediaPlaying(ByVal sender As Object)
@@ -703,10 +702,10 @@ Public Class PanelVideoPerf
     Private Sub MediaPlayer1_KeyDown(sender As Object, e As KeyEventArgs)
         Select Case e.KeyCode
             Case Keys.F
-                ToogleFullScreen()
+                ToggleFullScreen()
             Case Keys.Escape
                 ' Escape only leaves fullscreen, never enters it.
-                If _fullScreen Then ToogleFullScreen()
+                If _fullScreen Then ToggleFullScreen()
         End Select
     End Sub
 
@@ -753,7 +752,7 @@ Public Class PanelVideoPerf
             ' lapNumber stays -1 when there are no results or the position is before the first lap
             ' start. Only the video time is shown then.
             If lapNumber > 0 Then
-                textToShow &= vbCrLf & ResourceManager.GetText("chrono", "column_lap_name") & " " & CInt(Min(lapNumber, 99)).ToString & "  " & (New DateTime(chronoTimeSpan.Ticks).ToString("mm:ss.fff"))
+                textToShow &= vbCrLf & ResourceManager.GetText("chrono", "column_lap_name") & " " & Min(lapNumber, 99).ToString & "  " & (New DateTime(chronoTimeSpan.Ticks).ToString("mm:ss.fff"))
             End If
 
             MediaPlayer1.VideoTrackToolTipText = textToShow
@@ -800,7 +799,7 @@ Public Class PanelVideoPerf
         Static lowPassFilterV As New FilterLowPass()
         Static lowPassFilterH As New FilterLowPass()
 
-        Static direction As Integer = 1 ' after playing or stoping media, the filter is being reinitialized (1=init, 0=idle, 2=incremental)
+        Static filterCoef As Integer = 1 ' after playing or stoping media, the filter is being reinitialized (1=init, 0=idle, 2=incremental)
 
         ' Position in the motion log, in ms, is the video time minus the sync offset, clamped at
         ' 0. For example, video at 12.5 s with an offset of 2.0 s gives 10500; with an offset of
@@ -823,7 +822,7 @@ Public Class PanelVideoPerf
         ' reinitialise.
         If timestamp < _previousGaugeUpdateTimeStamp Then
             lastFoundSampleIndex = 0   ' retour arriere -> on remet la recherche depuis le début
-            direction = 1
+            filterCoef = 1
         End If
         _previousGaugeUpdateTimeStamp = timestamp
 
@@ -837,25 +836,25 @@ Public Class PanelVideoPerf
                 If lastFoundSampleIndex >= SelectedMotionFile.DataAcqList.Count - 1 Then Exit While
                 lastFoundSampleIndex += 1
                 ' A reinitialise request from a backward seek is kept for this tick.
-                If direction <> 1 Then direction = 2
+                If filterCoef <> 1 Then filterCoef = 2
             End While
 
             ' Valeurs pour les jauges
-            accel = lowPassFilterAccel.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Accel, direction)
-            accelY = lowPassFilterAccelY.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).AccelY, direction)
+            accel = lowPassFilterAccel.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Accel, filterCoef)
+            accelY = lowPassFilterAccelY.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).AccelY, filterCoef)
 
-            speed = lowPassFilterSpeed.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Speed, direction)
+            speed = lowPassFilterSpeed.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Speed, filterCoef)
 
-            coordinate.Latitude = lowPassFilterV.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Latitude, direction)
-            coordinate.Longitude = lowPassFilterH.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Longitude, direction)
+            coordinate.Latitude = lowPassFilterV.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Latitude, filterCoef)
+            coordinate.Longitude = lowPassFilterH.Update(SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Coordinate.Longitude, filterCoef)
 
-            angle = lowPassFilterA.Update(If(SelectedMotionFile.IsAngleValid, SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Angle, 0), direction)
+            angle = lowPassFilterA.Update(If(SelectedMotionFile.IsAngleValid, SelectedMotionFile.DataAcqList(lastFoundSampleIndex).Angle, 0), filterCoef)
 
         End If
 
         ' After the first update following a reset, later ticks pass 2, so the filters
         ' reinitialise only once per seek or stop.
-        direction = 2
+        filterCoef = 2
 
         ' Horizon
         _dialogHorizon.Angle = angle
@@ -983,7 +982,7 @@ Public Class PanelVideoPerf
 
             ' Copies the current toolbar choices into the file before writing. FileModified
             ' compares the same four fields, so the two lists must change together.
-            Me.SelectedMotionFile.MapPath = If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), "*")
+            Me.SelectedMotionFile.MapPath = If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID)
             Me.SelectedMotionFile.ChronoType = ToolStripButtonChronoType1.SelectedChronoType
             Me.SelectedMotionFile.VideoPath = ToolStripButtonVideoFile1.SelectedFile
             Me.SelectedMotionFile.VideoOffset = Me.SynchroVideo1.value
@@ -1070,7 +1069,7 @@ Public Class PanelVideoPerf
 
     End Sub
 
-    Private Sub ToogleFullScreen()
+    Private Sub ToggleFullScreen()
 
         ' Fullscreen is available only while a video is loaded, because the menu item is enabled
         ' only then.
@@ -1213,7 +1212,7 @@ Public Class PanelVideoPerf
             If Not File.Exists(Me.SelectedMotionFile.Path) Then Return True
 
             ' Get modifications status
-            result = result Or Not Me.SelectedMotionFile.MapPath.Equals(If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), "*"))
+            result = result Or Not Me.SelectedMotionFile.MapPath.Equals(If(Not Me.SelectedMapFile Is Nothing, MapFile.MakeShortMapFilePath(GlobalDefinition.MAP_PATH, Me.SelectedMapFile.Path), GlobalDefinition.NONE_MAP_ID))
             result = result Or Not Me.SelectedMotionFile.ChronoType = ToolStripButtonChronoType1.SelectedChronoType
             result = result Or Not Me.SelectedMotionFile.VideoPath = ToolStripButtonVideoFile1.SelectedFile
             result = result Or Not Me.SelectedMotionFile.VideoOffset = Me.SynchroVideo1.value
