@@ -243,7 +243,7 @@ Public Class TreeViewExplorer
     Public Function GetFullWidth() As Integer
         Dim maxWidth As Integer = 0
         ' A node counts only if every one of its ancestors is expanded.
-        Dim displayNodes As List(Of TreeNode) = GetDiplayNodes(MyBase.Nodes)
+        Dim displayNodes As List(Of TreeNode) = GetDisplayNodes(MyBase.Nodes)
         For Each node As TreeNode In displayNodes
             maxWidth = Math.Max(maxWidth, node.Bounds.Right)
         Next
@@ -1076,14 +1076,14 @@ Public Class TreeViewExplorer
     ''' </summary>
     ''' <param name="nodes"></param>
     ''' <returns></returns>
-    Protected Function GetDiplayNodes(nodes As TreeNodeCollection) As List(Of TreeNode)
+    Protected Function GetDisplayNodes(nodes As TreeNodeCollection) As List(Of TreeNode)
 
         Dim result As New List(Of TreeNode)
 
         For Each node As TreeNode In nodes
             result.Add(node)
             If (node.IsExpanded) Then
-                result.AddRange(GetDiplayNodes(node.Nodes))
+                result.AddRange(GetDisplayNodes(node.Nodes))
             End If
         Next
 
