@@ -10,7 +10,7 @@ Imports System.ComponentModel
 ''' </summary>
 Public Class HttpCommunication
 
-    Private FileToDowload As New List(Of FileInfos)
+    Private FileToDownload As New List(Of FileInfos)
     WithEvents ThreadDownload As New BackgroundWorker
     Public Event DownloadCompleted()
     Public Event DownloadProgressChanged(Value As Integer)
@@ -30,8 +30,8 @@ Public Class HttpCommunication
     ''' queue count before each file; one that has just left its loop starts again on completion.
     ''' </summary>
     Public Sub Download(ByVal Source As String, ByVal Destination As String)
-        SyncLock FileToDowload
-            FileToDowload.Add(New FileInfos(Source, Destination))
+        SyncLock FileToDownload
+            FileToDownload.Add(New FileInfos(Source, Destination))
             If Not ThreadDownload.IsBusy Then
                 ThreadDownload.WorkerReportsProgress = True
                 ThreadDownload.WorkerSupportsCancellation = True
@@ -57,9 +57,9 @@ Public Class HttpCommunication
         Dim Readed As Integer
         Dim File As FileInfos
         ' Always takes the first entry, so files download in the order they were queued.
-        While FileToDowload.Count > 0
-            SyncLock FileToDowload
-                File = FileToDowload.Item(0)
+        While FileToDownload.Count > 0
+            SyncLock FileToDownload
+                File = FileToDownload.Item(0)
             End SyncLock
             Try
                 Dim HttpReq As System.Net.HttpWebRequest = System.Net.WebRequest.Create(File.Source)
@@ -119,18 +119,18 @@ Public Class HttpCommunication
                 ' retried.
                 Trace.WriteLine("HttpCommunication - ThreadDownload_DoWork, " & ex.Message)
             End Try
-            SyncLock FileToDowload
-                FileToDowload.Remove(File)
+            SyncLock FileToDownload
+                FileToDownload.Remove(File)
                 ' An abort drops the files still queued.
-                If ThreadDownload.CancellationPending Then FileToDowload.Clear()
+                If ThreadDownload.CancellationPending Then FileToDownload.Clear()
             End SyncLock
         End While
     End Sub
 
     Private Sub ThreadDownload_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles ThreadDownload.RunWorkerCompleted
         ' An entry queued while the worker was leaving its loop found it still busy.
-        SyncLock FileToDowload
-            If FileToDowload.Count > 0 AndAlso Not ThreadDownload.IsBusy Then ThreadDownload.RunWorkerAsync()
+        SyncLock FileToDownload
+            If FileToDownload.Count > 0 AndAlso Not ThreadDownload.IsBusy Then ThreadDownload.RunWorkerAsync()
         End SyncLock
     End Sub
 
