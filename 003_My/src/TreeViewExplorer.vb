@@ -287,12 +287,12 @@ Public Class TreeViewExplorer
     ''' <param name="parentPath"></param>
     ''' <returns></returns>
     Public Function GetFiles(parentPath As String) As List(Of String)
-        Dim foldersPathList As New List(Of String)
+        Dim filesPathList As New List(Of String)
         Dim parentNode As TreeNode = FindNode(Me.Nodes, parentPath, True)
         If (parentNode IsNot Nothing) Then
-            GetFiles(parentNode.Nodes, foldersPathList)
+            GetFiles(parentNode.Nodes, filesPathList)
         End If
-        Return foldersPathList
+        Return filesPathList
     End Function
 
     ''' <summary>
