@@ -79,7 +79,7 @@ Public Class ToolStripButtonChronoType
         _currentEdit = False
         ' Balances the SuspendLayout in BeginEdit; Owner must be the same strip in both calls.
         If Owner IsNot Nothing Then Owner.ResumeLayout()
-        Dim currentSelection As ChronoType = If(GetItemValue(Of ChronoType)(SelectedItem) <> ChronoType.None, GetItemValue(Of ChronoType)(SelectedItem), 0)
+        Dim currentSelection As ChronoType = If(GetItemValue(Of ChronoType)(SelectedItem) <> ChronoType.None, GetItemValue(Of ChronoType)(SelectedItem), ChronoType.None)
         ' Fires only when the net result differs, so changing and restoring the value raises
         ' nothing.
         If _oldSelection <> currentSelection Then RaiseEvent SelectedChronoTypeChanged(Me, currentSelection)
@@ -92,7 +92,7 @@ Public Class ToolStripButtonChronoType
         ' SelectedValue matches item here because SelectedItem is assigned before the event is
         ' raised.
         Text = ResourceManager.GetText("chrono", "chrono_selection") & If(GetItemValue(Of ChronoType)(item) <> ChronoType.None, " " & SelectedValue.ToString, String.Empty)
-        If Not _currentEdit Then RaiseEvent SelectedChronoTypeChanged(Me, If(GetItemValue(Of ChronoType)(item) <> ChronoType.None, GetItemValue(Of ChronoType)(item), 0))
+        If Not _currentEdit Then RaiseEvent SelectedChronoTypeChanged(Me, If(GetItemValue(Of ChronoType)(item) <> ChronoType.None, GetItemValue(Of ChronoType)(item), ChronoType.None))
     End Sub
 
 #End Region
