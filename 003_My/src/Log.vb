@@ -38,7 +38,7 @@ Public Class Log
                 lngLineNumber = st.GetFrame(0).GetFileLineNumber
                 If strClassName <> Nothing Then
                     logText += " - "
-                    logText += strClassName.ToString
+                    logText += strClassName
                 End If
                 If lngLineNumber <> Nothing Then
                     logText += " - "

@@ -109,7 +109,7 @@ Public Class ToolStripButtonSelection
 
             _selectedItem = value
             If _selectedItem IsNot Nothing AndAlso _selectedItem.GetType Is GetType(ToolStripMenuItem) Then
-                DirectCast(_selectedItem, ToolStripMenuItem).Checked = True
+                _selectedItem.Checked = True
             End If
 
             ' Also raised with Nothing when the selection is cleared, so handlers must accept a
