@@ -1210,8 +1210,7 @@ Public Class TreeViewExplorer
     ''' <returns></returns>
     Protected Function GetTreeViewScrollPos() As Point
         ' Bar 0 is horizontal and bar 1 vertical, giving X and Y.
-        Dim scrollPos As New Point(GetScrollPos(Me.Handle, 0), GetScrollPos(Me.Handle, 1))
-        Return scrollPos
+        Return New Point(GetScrollPos(Me.Handle, 0), GetScrollPos(Me.Handle, 1))
     End Function
 
     ''' <summary>
