@@ -243,7 +243,7 @@ Public Class TreeViewExplorer
     Public Function GetFullWidth() As Integer
         Dim maxWidth As Integer = 0
         ' A node counts only if every one of its ancestors is expanded.
-        Dim displayNodes As List(Of TreeNode) = GetDiplayNodes(MyBase.Nodes)
+        Dim displayNodes As List(Of TreeNode) = GetDisplayNodes(MyBase.Nodes)
         For Each node As TreeNode In displayNodes
             maxWidth = Math.Max(maxWidth, node.Bounds.Right)
         Next
@@ -287,12 +287,12 @@ Public Class TreeViewExplorer
     ''' <param name="parentPath"></param>
     ''' <returns></returns>
     Public Function GetFiles(parentPath As String) As List(Of String)
-        Dim foldersPathList As New List(Of String)
+        Dim filesPathList As New List(Of String)
         Dim parentNode As TreeNode = FindNode(Me.Nodes, parentPath, True)
         If (parentNode IsNot Nothing) Then
-            GetFiles(parentNode.Nodes, foldersPathList)
+            GetFiles(parentNode.Nodes, filesPathList)
         End If
-        Return foldersPathList
+        Return filesPathList
     End Function
 
     ''' <summary>
@@ -1076,14 +1076,14 @@ Public Class TreeViewExplorer
     ''' </summary>
     ''' <param name="nodes"></param>
     ''' <returns></returns>
-    Protected Function GetDiplayNodes(nodes As TreeNodeCollection) As List(Of TreeNode)
+    Protected Function GetDisplayNodes(nodes As TreeNodeCollection) As List(Of TreeNode)
 
         Dim result As New List(Of TreeNode)
 
         For Each node As TreeNode In nodes
             result.Add(node)
             If (node.IsExpanded) Then
-                result.AddRange(GetDiplayNodes(node.Nodes))
+                result.AddRange(GetDisplayNodes(node.Nodes))
             End If
         Next
 
@@ -1210,8 +1210,7 @@ Public Class TreeViewExplorer
     ''' <returns></returns>
     Protected Function GetTreeViewScrollPos() As Point
         ' Bar 0 is horizontal and bar 1 vertical, giving X and Y.
-        Dim scrollPos As New Point(GetScrollPos(Me.Handle, 0), GetScrollPos(Me.Handle, 1))
-        Return scrollPos
+        Return New Point(GetScrollPos(Me.Handle, 0), GetScrollPos(Me.Handle, 1))
     End Function
 
     ''' <summary>
