@@ -1031,7 +1031,7 @@ Public Class PanelVideoPerf
 
         Try
 
-            Dim filePath, newName, defaultName As String
+            Dim filePath, newName As String
             ' Repeats until the user enters a name not already in the favourites folder. Cancel
             ' leaves without saving.
             Do
@@ -1040,8 +1040,7 @@ Public Class PanelVideoPerf
                 ' Proposes a name that does not collide, as the dialog's default.
                 filePath = Utils.FileAutoRename(filePath)
 
-                defaultName = IO.Path.GetFileNameWithoutExtension(filePath)
-                newName = defaultName
+                newName = IO.Path.GetFileNameWithoutExtension(filePath)
 
                 If DialogExplorerCreateNew.ShowDialog(Me, ResourceManager.GetText("file_system", "save_to_favourites"), newName) <> DialogResult.OK Then Exit Sub
 
