@@ -72,7 +72,7 @@ Public Class RdaFile
             Try
                 ' File1.1: Write version
                 bwRa1.Write(Ra1File.FileId)
-                ' The version-2 layout below, under the label Ra1File_v2 reads back.
+                ' The version-2 layout below is the one Ra1File_v2 reads back.
                 bwRa1.Write(Ra1File_v2.CurrentVersion)
                 bwRa1.Write(True)
 
