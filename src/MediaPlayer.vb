@@ -128,7 +128,7 @@ Public Class MediaPlayer
     End Sub
 
     Private Sub MediaPlayer_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyClass.MouseMove
-        _mediaPlayerMouseInside = True
+        _mediaPlayerMouseInside = False
     End Sub
 
     Private Sub MediaPlayer_MouseLeave(sender As Object, e As System.EventArgs) Handles MyClass.MouseLeave
