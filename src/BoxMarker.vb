@@ -229,9 +229,7 @@ Public Class BoxMarker
     End Sub
 
     Private Sub BoxMarker_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
-        Using flag As Bitmap = My.Resources.FlagMouse
-            _mouseImage = New Bitmap(flag)
-        End Using
+        _mouseImage = My.Resources.FlagMouse
         Refresh()
     End Sub
 
